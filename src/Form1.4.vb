@@ -1,0 +1,294 @@
+Imports System.Net
+Imports System.Text
+Imports System.Threading
+Imports System.IO
+Imports System.IO.Path
+Imports System.Windows.Forms
+
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Get redirect file list.
+    Public Sub get_http(ByRef tcount As Integer, ByRef mdata() As String, ByRef offset As Integer, ByRef compext As String, ByRef errflag As Integer, ByRef cacheans As Boolean)
+        Dim pos As Object
+        Dim lastslash As Object
+        Dim intoutstream As StreamReader
+        Dim WebPage As Object
+        Dim buff As Byte()
+        Dim [cchar] As Object
+        Dim clentry As Object
+        Dim p1 As Object
+        Dim pos1 As Object
+        Dim clength As Object
+        Dim done As Object
+        Dim when2 As Object
+        rtupd("Getting redirect file listing via HTTP, please wait...")
+
+        ' When this cache file exists it is used no matter what rurl is, so a stale listing
+        ' persists until the file is deleted.
+        If File.Exists(Form1.uccpath & "\~templist.txt") = True Then
+            rtupd("Using cached look up..", False)
+            intoutstream = File.OpenText(Form1.uccpath & "\~templist.txt")
+            WebPage = intoutstream.ReadToEnd
+            intoutstream.Close()
+        Else
+            ' DownloadData throws on network or HTTP failure; errors are trapped here so they can
+            ' be logged and reported through errflag instead.
+            On Error Resume Next
+
+            buff = WebClient1.DownloadData(rurl)
+            If Err.Number > 0 Then
+                rtupd("Error--" & Err.Description)
+                Err.Clear()
+                On Error GoTo 0
+                ' errflag = 1 tells the caller no list was built; mdata and tcount are left as
+                ' they were.
+                errflag = 1
+                Exit Sub
+            End If
+            On Error GoTo 0
+            ' ASCII decoding turns any byte above 127 into "?", so only %-escaped non-ASCII names
+            ' survive intact.
+            WebPage = System.Text.Encoding.ASCII.GetString(buff)
+
+
+            ' The cache is only written when cacheans is set; the cached copy is the decoded ASCII
+            ' text.
+            If cacheans = True Then
+                FileOpen(1, uccpath & "\~templist.txt", OpenMode.Output)
+                PrintLine(1, WebPage)
+                rtupd("File listing cached.", False)
+
+                FileClose(1)
+            End If
+
+        End If
+        If WebPage = "" Then
+            rtupd("Nothing returned from server, check URL.  Server may be down.")
+            errflag = 1
+            Exit Sub
+        End If
+        rtupd("Got file list, parsing data.....")
+
+        lastslash = -1
+        ' mdata is reset to a single slot, so tcount must come in as 0 or the first store is out
+        ' of range.
+        ReDim mdata(0)
+        ' Every position is tested, so each "A HREF" in the page, in any case, counts as one
+        ' entry.
+        For p1 = 1 To Len(WebPage) - 6
+            If UCase(Mid(WebPage, p1, 6)) = "A HREF" Then 'this is a file entry
+                'find the end
+                clentry = 0
+                [cchar] = ""
+                ' clentry ends as the distance from the "A" to the first ">" after it.
+                While [cchar] <> ">"
+                    clentry = clentry + 1
+                    [cchar] = Mid(WebPage, p1 + clentry, 1)
+                End While
+                'don't check for more code...assume only one
+                'tell what kind of entry it is--file or dir
+                If Mid(WebPage, p1 + clentry - 4 + offset, Len(compext)) = compext Then
+                    'It is an actual file
+
+                    mdata(tcount) = Mid(WebPage, (p1 + 8), clentry - 13 + offset)
+                    'do a convert to upper on file name if user requested it
+                    If Form1.cscomp = False Then
+                        ' Names are upper-cased when cscomp is False and left as sent when it is
+                        ' True.
+                        mdata(tcount) = UCase(mdata(tcount))
+                    End If
+
+
+                    'get the proper filename by removing the web server link info
+                    Do
+                        ' Keeps only the text after the last "/", e.g. "maps/DM-Foo.unr.uz"
+                        ' becomes "DM-Foo.unr.uz".
+                        pos = InStr(1, mdata(tcount), "/")
+                        If pos <> 0 Then
+                            mdata(tcount) = Strings.Right(mdata(tcount), Len(mdata(tcount)) - pos)
+                        Else
+                            Exit Do
+                        End If
+                    Loop
+                    Do
+                        ' Each pass of this loop decodes at most the first &amp; and the first %
+                        ' escape.
+                        If InStr(1, mdata(tcount), "&amp;", CompareMethod.Text) <> 0 Then
+                            pos1 = InStr(1, mdata(tcount), "&amp;", CompareMethod.Text)
+                            clength = Mid(mdata(tcount), pos1, 5)
+                            done = mdata(tcount)
+
+                            ' Drops the 5-character entity: "a&amp;b" has length 7 and pos1 2,
+                            ' giving "a" & "&" & Right(…, 1) = "a&b".
+                            mdata(tcount) = Strings.Left(done, pos1 - 1) & "&" & Strings.Right(done, Len(done) - 4 - pos1)
+                        End If
+                        If InStr(1, mdata(tcount), "%", CompareMethod.Text) <> 0 Then
+                            pos1 = InStr(1, mdata(tcount), "%", CompareMethod.Text)
+                            clength = Mid(mdata(tcount), pos1, 3)
+                            done = mdata(tcount)
+                            ' The escapes are matched in lower case, so %5D and %5d give the same
+                            ' character.
+                            Select Case LCase(clength)
+                                Case "%20"
+                                    [cchar] = " "
+                                Case "%5d"
+
+                                    [cchar] = "]"
+                                Case "%5b"
+                                    [cchar] = "["
+                                Case "%7b"
+                                    [cchar] = "{"
+                                Case "%7d"
+                                    [cchar] = "}"
+                                Case "%60"
+                                    [cchar] = "`"
+                                Case "%5c"
+                                    [cchar] = "\"
+                                Case "%fc"
+                                    [cchar] = "ü"
+                                Case "%23"
+                                    [cchar] = "#"
+                                Case "%25"
+                                    [cchar] = "%"
+                                Case "%5e"
+                                    [cchar] = "^"
+                                Case "%7e"
+                                    [cchar] = "~"
+                                Case "%2b"
+                                    [cchar] = "+"
+                                Case Else
+                                    ' An unknown escape is put back unchanged and when2 ends the
+                                    ' loop, since the same "%" would otherwise be found again on
+                                    ' every pass.
+                                    [cchar] = clength
+                                    when2 = True
+                            End Select
+                            ' Drops the 3-character escape: "a%20b" has length 5 and pos1 2,
+                            ' giving "a" & " " & "b".
+                            mdata(tcount) = Strings.Left(done, pos1 - 1) & [cchar] & Strings.Right(done, Len(done) - 2 - pos1)
+                            If when2 = False Then
+                                Continue Do
+                            Else
+                                when2 = False
+                                Exit Do
+                            End If
+
+                        Else
+                            Exit Do
+                        End If
+                    Loop
+                    tcount = tcount + 1
+                    ' The array always holds one spare empty slot past the last stored name.
+                    ReDim Preserve mdata(tcount)
+                End If
+            End If
+        Next
+
+        ' Leaves tcount as the index of the last filled entry, or -1 when no file link was found.
+        tcount = tcount - 1
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles command1.Click
+        rtstatus.Clear()
+        torratia()
+    End Sub
+
+
+    Private Sub SetText(newText As String)
+        Dim mcall As SetTextCallback
+        ' InvokeRequired required compares the thread ID of the
+        ' calling thread to the thread ID of the creating thread.
+        ' If these threads are different, it returns true.
+        If rtstatus.InvokeRequired = True Then ' need to do thread safe call so we need the "invoke" object
+            ' Re-invokes SetText on the thread that created rtstatus, where InvokeRequired is
+            ' False.
+            mcall = New SetTextCallback(AddressOf SetText)
+            Me.Invoke(mcall, New Object() {newText})
+        Else
+            rtstatus.Text = newText
+        End If
+    End Sub
+
+
+    Public Sub rtupd(ByVal msg As String, Optional ByRef clear As Boolean = False, Optional ByRef addcrlf As Boolean = True)
+        If clear = False Then
+
+            rtstatus.AppendText(msg)
+        Else
+            ' clear = True replaces the whole log with msg instead of appending.
+            rtstatus.Text = msg
+        End If
+        If addcrlf = True Then
+            rtstatus.AppendText(vbCrLf)
+        End If
+        ' Moving the caret to the end and scrolling keeps the newest line in view.
+        rtstatus.SelectionStart = Len(rtstatus.Text)
+        rtstatus.ScrollToCaret()
+        If frmSplash.automated = True Then
+            ' In automated runs each message is also appended to log.txt, without the status box
+            ' formatting.
+            FileOpen(1, apppath & "\log.txt", OpenMode.Append)
+            PrintLine(1, msg)
+            FileClose(1)
+        End If
+        Console.WriteLine(msg)
+    End Sub
+
+    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+        ' The settings window is only recreated after it has been closed and disposed; otherwise
+        ' the existing one is shown again.
+        If form3.IsDisposed = True Then
+            form3 = New Form3
+        End If
+        form3.Show()
+        form3.Text1.Text = uccpath
+        form3.Text2.Text = comppath
+        form3.text3.Text = cfolder
+        form3.text4.Text = decomppath
+        form3.TextBox1.Text = ftptempfolder
+        form3.Check1.Checked = cscomp
+        form3.Check2.Checked = cachehtml
+        form3.Check3.Checked = TOsmall
+        form3.Check4.Checked = useexcep
+        form3.check5.Checked = copyfile
+        form3.check6.Checked = ignoredir
+        Select Case utversion
+            Case 1
+                ' The Check3 (TOsmall) option is only enabled for versions 1 and 5.
+                form3.Check3.Enabled = True
+                form3.ComboBox1.Items.Add("Original Content")
+                form3.ComboBox1.Items.Add("Original & Bonus Pack Content")
+                form3.ComboBox1.Items.Add("Custom (ut1custom.ini)")
+            Case 2
+                form3.Check3.Enabled = False
+                form3.ComboBox1.Items.Add("Original Content")
+                form3.ComboBox1.Items.Add("Original & Bonus Pack Content")
+                form3.ComboBox1.Items.Add("Custom (2k3custom.ini)")
+            Case 3
+                form3.Check3.Enabled = False
+                form3.ComboBox1.Items.Add("Original Content")
+                form3.ComboBox1.Items.Add("Original & Bonus Pack Content")
+                form3.ComboBox1.Items.Add("Custom (xmpcustom.ini)")
+            Case 4
+                form3.Check3.Enabled = False
+                form3.ComboBox1.Items.Add("Original Content")
+                form3.ComboBox1.Items.Add("Original & Bonus Pack Content")
+                form3.ComboBox1.Items.Add("Custom (2k4custom.ini)")
+            Case 5
+                form3.Check3.Enabled = True
+                form3.ComboBox1.Items.Add("Original Content")
+                form3.ComboBox1.Items.Add("Original & Bonus Pack Content")
+                form3.ComboBox1.Items.Add("Custom (ut1custom.ini)")
+        End Select
+        form3.ComboBox1.Text = elist_touse
+        ' The content list is only selectable while Check4 (useexcep) is checked.
+        If form3.Check4.Checked = True Then
+            form3.ComboBox1.Enabled = True
+        Else
+            form3.ComboBox1.Enabled = False
+        End If
+        form3.Focus()
+    End Sub
+End Class

@@ -1,0 +1,433 @@
+Imports EnterpriseDT.Net.Ftp
+Imports Microsoft.Win32
+Imports System.Runtime.InteropServices
+Imports System.IO
+
+Partial Public Class Form1
+
+    Inherits System.Windows.Forms.Form
+
+    'Variable Definitions
+    ' 2 = UT2k3, 3 = U2XMP, 4 = UT2k4, 5 = UT1 via uz2, otherwise it holds the installpath of the mod.  Anything other than 1-5 should be a full installpath to a mod
+
+    ''' <summary>
+    ''' tcount ends as the last used index of mdata, not a count: -1 means no match, so callers use
+    ''' tcount + 1 as the number of files.
+    ''' </summary>
+    Sub get_ftp(ByRef tcount As Integer, ByRef mdata() As String, ByRef offset As Integer, ByRef compext As String, ByRef errflag As Integer, ByRef cacheans As Boolean) ' Checks redirect server via  FTP for files that exist
+        'this sub only reads data - it opens a connection to the redirect server, gets a list of the files there, and stores the information in mdata
+        'tcount is used to indicate the total number of entries in mdata - this is a max which is found in the loop and stored temporarily.  mdata() is dimmensioned in this sub to tcount+1 after filtering relevant file types
+        'This subroutine looks for compression file types only
+        Dim q As String = "Getting redirect file listing via FTP, please wait..."
+        rtupd(q, False, True)
+
+
+        Dim ftpc As New FTPClient()
+        AddHandler ftpc.BytesTransferred, AddressOf ftpupd
+        Dim rList
+        Try
+            If ftppasv Then
+                ftpc.ConnectMode = FTPConnectMode.PASV
+            Else
+                ftpc.ConnectMode = FTPConnectMode.ACTIVE
+            End If
+
+            ftpc.RemoteHost = ftpserv
+            ' ftpport is a string, so a non-numeric value fails here inside the Try and is
+            ' reported through errflag like any other connection failure.
+            ftpc.ControlPort = ftpport
+            ftpc.Connect()
+            ftpc.User(ftpuser)
+            ftpc.Password(ftppass)
+            ftpc.TransferType = FTPTransferType.BINARY
+            ' With no base path, the listing is taken from the login directory.
+            If ftppath <> "" Then ftpc.ChDir(ftppath)
+            Dim q1 As String = "Connected"
+            rtupd(q1, False, True)
+            rList = ftpc.Dir()
+            ftpc.Quit()
+        Catch ex As Exception
+            Dim tque As String = ex.Message
+            rtupd(tque, False, True)
+            ' Returning here leaves tcount and mdata as the caller passed them, so callers must
+            ' check errflag before reading them.
+            errflag = 1
+            Return
+        End Try
+        Dim q2 As String = "Got file list, parsing data..."
+        rtupd(q2, False, True)
+        'we should only return files with the compression extension given.  The compext field will only have the correct four letters in it
+        tcount = -1
+        Dim i, rname
+        For i = 0 To UBound(rList)
+            rname = rList(i)
+            ' Only the trailing characters are compared. The extra character removed below is the
+            ' dot, e.g. "CTF-Face.unr.uz2" with compext "uz2" is stored as "CTF-Face.unr".
+            If Strings.Right(rname, Len(compext)) = compext Then
+                tcount = tcount + 1
+                ReDim Preserve mdata(tcount)
+                mdata(tcount) = Strings.Left(rname, Len(rname) - Len(compext) - 1)
+            End If
+        Next i
+
+        Return
+
+    End Sub
+
+    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+        Shell("explorer " & apppath & "\Help\TORRATIA Readme.htm")
+    End Sub
+
+    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+        If frmabout.IsDisposed = True Then
+            frmabout = New frmAbout()
+        End If
+        frmabout.Show()
+    End Sub
+
+
+
+    Private Sub Label3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label3.Click
+        Dim q1 As String = ""
+        rtupd(q1, True, True)
+    End Sub
+
+    Private Sub mnuHqt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHqt.Click
+        ' The temporary list in the ucc folder is deleted whenever the lookup type changes, so no
+        ' listing from the previous type is left behind.
+        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+        qtype = 1
+        mnuHqt.Checked = True
+        mnuFqt.Checked = False
+        mnuLqt.Checked = False
+        StatusBar1.Panels(1).Text = "Redirect:  HTTP"
+        ' The sanity check is only offered for HTTP, and the browse button only for Local.
+        mnuSanityCheck.Enabled = True
+        Text2.Enabled = True
+        Text2.Text = rurl
+        Label2.Text = "Redirect server to query (URL):"
+        Button1.Visible = False
+    End Sub
+
+    Private Sub mnuFqt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFqt.Click
+        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+        qtype = 2
+        mnuHqt.Checked = False
+        mnuFqt.Checked = True
+        mnuLqt.Checked = False
+        StatusBar1.Panels(1).Text = "Redirect:  FTP"
+        mnuSanityCheck.Enabled = False
+        Text2.Enabled = False
+        Text2.Text = "Server specified in 'Redirect FTP Settings' will be used"
+        Label2.Text = "Redirect server to query (FTP):"
+        Button1.Visible = False
+    End Sub
+
+    Private Sub mnuLqt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLqt.Click
+        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+        qtype = 3
+        mnuHqt.Checked = False
+        mnuFqt.Checked = False
+        mnuLqt.Checked = True
+        StatusBar1.Panels(1).Text = "Redirect: Local"
+        mnuSanityCheck.Enabled = False
+        Text2.Enabled = True
+        Text2.Text = qfileloc
+        Label2.Text = "Redirect server to query (Local Path):"
+        Button1.Visible = True
+
+    End Sub
+
+    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        FolderBrowserDialog1.Reset()
+        ' Opening the dialog at the current text lets the user start from the folder already
+        ' entered.
+        FolderBrowserDialog1.SelectedPath = Text2.Text
+        If FolderBrowserDialog1.ShowDialog = DialogResult.OK Then Text2.Text = FolderBrowserDialog1.SelectedPath
+
+
+    End Sub
+    Sub get_local(ByRef tcount As Integer, ByRef mdata() As String, ByRef offset As Integer, ByRef compext As String, ByRef errflag As Integer, ByRef cacheans As Boolean) ' Checks local directory for files that exist
+        'this sub only reads data - it opens a connection to the redirect server, gets a list of the files there, and stores the information in mdata
+        'tcount is used to indicate the total number of entries in mdata - this is a max which is found in the loop and stored temporarily.  mdata() is dimmensioned in this sub to tcount+1 after filtering relevant file types
+        'This subroutine looks for compression file types only
+        Dim q As String = "Getting redirect file listing via Local Dir, please wait..."
+        rtupd(q, False, True)
+
+        Dim folderpath, filespec
+        tcount = -1 'redimension to one - we will dimension to tcount later
+        ReDim mdata(0)
+        folderpath = Text2.Text
+        ' A trailing backslash is dropped so the pattern below does not get a doubled separator.
+        If Strings.Right(folderpath, 1) = "\" Then
+            folderpath = Strings.Left(folderpath, Len(folderpath) - 1)
+        End If
+        filespec = folderpath & "\*." & compext
+        ' Dir with a pattern starts a new search; each later Dir() call without arguments
+        ' continues that search.
+        mdata(0) = Dir(filespec)
+        If Not mdata(0) = "" Then
+            tcount = 0
+            mdata(0) = Strings.Left(mdata(0), Len(mdata(0)) - Len(compext) - 1)
+        Else
+            tcount = -1
+            Return
+        End If
+        Dim dirdata As Object = "1"
+        ' The loop always stores one extra empty entry when Dir runs out. With two matches tcount
+        ' reaches 2 with mdata(2) = "", and the decrement after the loop brings it back to 1.
+        Do While Not dirdata = ""
+            dirdata = Dir()
+            tcount = tcount + 1
+            ReDim Preserve mdata(tcount)
+
+            mdata(tcount) = dirdata
+            If dirdata <> "" Then mdata(tcount) = Strings.Left(mdata(tcount), Len(mdata(tcount)) - Len(compext) - 1)
+        Loop
+        tcount = tcount - 1
+    End Sub
+    Private Sub mnuU2XMPm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuU2XMPm.Click
+        If Not mnuU2XMPm.Checked Then
+            If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+            ' Settings are written while utversion still holds the previous version and then read
+            ' for the new one. On the very first selection there is nothing to write.
+            If Not IsNothing(utversion) Then writereg() 'write to the registry
+            utversion = 3
+            readreg()
+            mnuUT1m.Checked = False
+            mnuUT2k3m.Checked = False
+            mnuU2XMPm.Checked = True
+            mnuUT2k4.Checked = False
+            mnuUT1UZ.Checked = False
+            rtstatus.Clear()
+            mnuUinstall.Enabled = False
+            mnuUList.Enabled = False
+        End If
+    End Sub
+    ''' <summary>
+    ''' Unlike the redirect readers, nfiles ends as a count, not a last index. fdata entries keep
+    ''' their extension.
+    ''' </summary>
+    Sub filelist(ByRef fdata() As String, ByRef dirdata() As String, ByRef nfiles As Integer, ByRef errorflag As String) ' Produces a listing of file data from the FileLoc folder or subfolder
+        Dim q As String = "Getting directory listing of " & Text1.Text & " folder..."
+        rtupd(q, False, True)
+        Dim temp As Object
+        temp = Dir(Text1.Text & "\*.u*")
+        If temp = "" Then
+            q = "No unreal related files found in " & fileloc
+            rtupd(q, True, True)
+            errorflag = "True"
+            Exit Sub
+        Else
+            ReDim fdata(0)
+            ReDim dirdata(0)
+            fdata(0) = temp
+            dirdata(0) = fileloc
+            nfiles = 1
+        End If
+        ' As in get_local, the loop appends a trailing empty entry. Three files give nfiles = 4
+        ' and then 3 after the decrement.
+        Do While Not temp = ""
+            ReDim Preserve fdata(nfiles)
+            ReDim Preserve dirdata(nfiles)
+            temp = Dir()
+            fdata(nfiles) = temp
+            dirdata(nfiles) = fileloc
+            nfiles = nfiles + 1
+        Loop
+        nfiles = nfiles - 1
+    End Sub
+
+    Sub filelist_recursive(ByRef fdata() As String, ByRef dirdata() As String, ByRef nfiles As Integer, ByRef errorflag As String) ' Produces a recursive listing of file data from the FileLoc folder or subfolder
+        'use dir /B/S
+
+        Dim q As String
+        Dim comspec, qcom, combatch, filelist, retcode
+        Dim qt As String = """"
+        q = "Getting recursive directory listing of " & Text1.Text & " folder..."
+        rtupd(q, False, True)
+        combatch = uccpath & "\~RSClist.bat"
+        filelist = uccpath & "\~RSCfilelist.txt"
+        FileOpen(4, combatch, OpenMode.Output)
+        'this wacky code allows us to write bat commands
+        PrintLine(4, "dir /s/b " & qt & Replace(fileloc, "%", "%%") & "\*.u*" & qt & " >" & qt & Replace(filelist, "%", "%%") & qt)
+        ' The batch file deletes itself as its last command, so only the list file remains
+        ' afterwards.
+        PrintLine(4, "del " & qt & Replace(combatch, "%", "%%") & qt)
+        FileClose(4)
+        comspec = Environ("COMSPEC")
+        qcom = comspec & " /c " & qt & combatch & qt ' Shell command to execute batch. Qt = quotation mark, bypasses same mark in spaces ("Program Files")
+        ' Shell waits for the batch to finish, so the list file is complete before it is opened
+        ' below.
+        retcode = Shell(qcom, AppWinStyle.Hide, True)
+        If Not File.Exists(filelist) Then
+            q = "Error opening file listing!"
+            rtupd(q, True, True)
+            errorflag = "True"
+            Exit Sub
+        Else
+            FileOpen(4, filelist, OpenMode.Input)
+        End If
+        ReDim dirdata(0)
+        ReDim fdata(0)
+        ' nfiles is not reset here, so it must arrive as 0. No trailing empty entry is added, so
+        ' no decrement is needed.
+        Do While Not EOF(4) = True
+            retcode = LineInput(4)
+            ReDim Preserve dirdata(nfiles)
+            ReDim Preserve fdata(nfiles)
+            fdata(nfiles) = System.IO.Path.GetFileName(retcode)
+            dirdata(nfiles) = System.IO.Path.GetDirectoryName(retcode)
+            nfiles = nfiles + 1
+        Loop
+        FileClose(4)
+        ' The list file is removed after reading, so every run writes a fresh one.
+        Kill(filelist)
+        If Val(nfiles) = 0 Then
+            q = "No unreal related files found locally!"
+            rtupd(q, True, True)
+            errorflag = "True"
+        End If
+    End Sub
+    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
+        MsgBox("Select multiple files by holding down ctrl.")
+        Dim mdata
+        MnuCompress_Click("", mdata)
+    End Sub
+
+    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
+        MsgBox("Select multiple files by holding down ctrl.")
+        Dim mdata
+        mnuDecompress_Click("", mdata)
+    End Sub
+
+    Private Sub mnuConvertCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuConvertCache.Click
+
+        ' A closed form is disposed and cannot be shown again, so a new instance is made.
+        If frmcache.IsDisposed = True Then
+            frmcache = New frmCache()
+        End If
+        frmcache.Show()
+        frmcache.TextBox1.Text = ccfolder
+        frmcache.CheckBox1.Checked = cdelete
+        frmcache.CheckBox2.Checked = chierarchy
+        frmcache.CheckBox3.Checked = coverwrite
+
+    End Sub
+
+    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
+        Dim i, j, exist
+        Dim t0, t2, maxi As Integer
+        Dim t1, t3, ext As String
+        Dim rdata() As String
+        Dim t1data() As String
+        Dim t2data() As String
+        Dim err1 As Integer
+
+        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+        Dim q As String = "Searching for files not used on gameserver, but still present on redirect"
+        rtupd(q, False, True)
+
+        ' Version 1 looks for lzma, 2 to 4 look for uz2 and 5 looks for uz. Any other value, such
+        ' as a mod install path, ends the search before anything is disabled.
+        Select Case utversion
+            Case 1
+                ext = "lzma"
+                maxi = -1
+            Case 2
+                ext = "uz2"
+            Case 3
+                ext = "uz2"
+            Case 4
+                ext = "uz2"
+            Case 5
+                ext = "uz"
+                maxi = 1
+            Case Else
+                Exit Sub
+        End Select
+        q = "Getting file list from redirect server, please wait..."
+        rtupd(q, True, True)
+
+        ' From here on, every exit path has to call enable_items.
+        disable_items()
+        Select Case qtype
+            Case 1 'Redirect via HTTP
+                get_http(t0, rdata, maxi, ext, err1, "False")
+            Case 2 'Redirect via FTP
+                get_ftp(t0, rdata, maxi, ext, err1, "False")
+            Case 3 'Redirect via LOCAL
+                get_local(t0, rdata, maxi, ext, err1, "False")
+            Case Else
+                enable_items()
+                Exit Sub
+        End Select
+
+        If err1 > 0 Then
+            enable_items()
+            Exit Sub
+        End If
+        If t0 = -1 Then
+            q = "No files found on redirect"
+            rtupd(q, False, True)
+            enable_items()
+            Exit Sub
+        End If
+        ' & binds more loosely than +, so this shows t0 + 1, the number of redirect files.
+        q = t0 + 1 & " Files found on redirect server"
+        rtupd(q, False, True)
+
+        If Me.CheckBox1.Checked Then
+            'this is an amalgamation of filelist and batchout_specific
+            filelist_recursive(t1data, t2data, t1, t3)
+        Else
+            filelist(t1data, t2data, t1, t3)
+        End If
+
+        If t3 = "True" Then
+            enable_items()
+            Exit Sub
+        End If
+        q = "Found " & t1 & " unreal files locally."
+        rtupd(q, False, True)
+        q = "======================================================"
+        rtupd(q, False, True)
+        ' t0 is a last index and t1 is a count, hence the different upper bounds. Redirect names
+        ' have already lost their compression extension, so "CTF-Face.unr" from the redirect
+        ' matches the local "CTF-Face.unr".
+        For i = 0 To t0
+            For j = 0 To t1 - 1
+                If rdata(i) = t1data(j) Then
+                    exist = True
+                    Exit For
+                End If
+            Next j
+            If exist = False Then
+                ' The heading is printed only before the first missing file.
+                If t2 = 0 Then
+                    q = "Files on redirect, but missing locally:"
+                    rtupd(q, False, True)
+                End If
+                t2 = t2 + 1
+                q = rdata(i) & "." & ext
+                rtupd(q, False, True)
+            End If
+            ' exist is cleared for every redirect file; otherwise one match would hide every later
+            ' missing file.
+            exist = False
+        Next i
+        q = "======================================================"
+        rtupd(q, False, True)
+        q = "Found " & t2 & " files on the redirect that aren't used locally"
+        rtupd(q, False, True)
+        If t2 > 0 Then
+            q = "You can remove these files from your redirect if they aren't being used."
+            rtupd(q, False, True)
+        End If
+        enable_items()
+
+
+    End Sub
+
+
+End Class
