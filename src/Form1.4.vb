@@ -270,7 +270,7 @@ Partial Public Class Form1
                 form3.Check3.Enabled = False
                 form3.ComboBox1.Items.Add("Original Content")
                 form3.ComboBox1.Items.Add("Original & Bonus Pack Content")
-                form3.ComboBox1.Items.Add("Custom (xmpcustom.ini)")
+                form3.ComboBox1.Items.Add("Custom (u2xmpcustom.ini)")
             Case 4
                 form3.Check3.Enabled = False
                 form3.ComboBox1.Items.Add("Original Content")
@@ -291,4 +291,112 @@ Partial Public Class Form1
         End If
         form3.Focus()
     End Sub
+
+    ' Text1 stands for the game folder (Local) or the game server's FTP folder (FTP).
+    Private Sub Text1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Text1.TextChanged
+        If utqtype = 1 Then
+            fileloc = Text1.Text
+        Else
+            ftpfileloc = Text1.Text
+        End If
+    End Sub
+
+    ' Text2 stands for the redirect URL (HTTP) or folder (Local); in FTP mode it holds a notice.
+    Private Sub Text2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Text2.TextChanged
+        Select Case qtype
+            Case 1
+                rurl = Text2.Text
+            Case 3
+                qfileloc = Text2.Text
+        End Select
+    End Sub
+
+    Private Sub command2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles command2.Click
+        FolderBrowserDialog1.Reset()
+        FolderBrowserDialog1.SelectedPath = Text1.Text
+        If FolderBrowserDialog1.ShowDialog = DialogResult.OK Then Text1.Text = FolderBrowserDialog1.SelectedPath
+    End Sub
+
+    Private Sub command5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles command5.Click
+        ftp()
+    End Sub
+
+    ' Saves the current profile, makes the chosen one current and loads its settings.
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
+        If Not initgui Then Exit Sub
+        writereg()
+        If ComboBox1.SelectedIndex = 0 Then
+            SaveSetting("TORRATIA2", "Global", "Current", "")
+        Else
+            SaveSetting("TORRATIA2", "Global", "Current", ComboBox1.Text)
+        End If
+        readreg()
+    End Sub
+
+    Private Sub MenuItem27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem27.Click
+        Dim name As String = InputBox("Name of the new profile:", "New Profile")
+        If name = "" Then Exit Sub
+        SaveSetting("TORRATIA2_" & name, "Config", "mode", utversion)
+        SaveSetting("TORRATIA2_" & name, "Config", "name", name)
+        ComboBox1.SelectedIndex = ComboBox1.Items.Add(name)
+    End Sub
+
+    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click
+        If ComboBox1.SelectedIndex <= 0 Then
+            rtupd("The Default profile cannot be deleted.", False, True)
+            Exit Sub
+        End If
+        Dim name As String = ComboBox1.Text
+        ComboBox1.SelectedIndex = 0
+        DeleteSetting("TORRATIA2_" & name)
+        ComboBox1.Items.Remove(name)
+        rtupd("Profile " & name & " deleted.", False, True)
+    End Sub
+
+    ' Redirect FTP Settings ("r") and Game Server FTP Settings share frmftp.
+    Private Sub mnuFTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFTP.Click, MenuItem26.Click
+        If frmftp.IsDisposed = True Then
+            frmftp = New frmftp
+        End If
+        If sender Is mnuFTP Then
+            ftpset = "r"
+            frmftp.Text1.Text = ftpserv
+            frmftp.Text2.Text = ftpuser
+            frmftp.Text3.Text = ftppass
+            frmftp.Text4.Text = ftppath
+            frmftp.Text5.Text = ftpport
+            frmftp.CheckBox1.Checked = ftppasv
+        Else
+            ftpset = "ut"
+            frmftp.Text1.Text = utftpserv
+            frmftp.Text2.Text = utftpuser
+            frmftp.Text3.Text = utftppass
+            frmftp.Text4.Text = utftppath
+            frmftp.Text5.Text = utftpport
+            frmftp.CheckBox1.Checked = utftppasv
+        End If
+        frmftp.Show()
+        frmftp.Focus()
+    End Sub
+
+    Private Sub mnuClear_Cache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClear_Cache.Click
+        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+        rtupd("Cache cleared.", False, True)
+    End Sub
+
+    Private Sub MnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuExit.Click
+        Me.Close()
+    End Sub
+
+    ' The current settings for a bug report; no password is shown.
+    Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
+        rtupd("TORRATIA version " & Versionstr & ", game version " & utversion & ", profile " & sufprofile, False, True)
+        rtupd("uccpath=" & uccpath & " fileloc=" & fileloc & " comppath=" & comppath & " decomppath=" & decomppath, False, True)
+        rtupd("cfolder=" & cfolder & " ccfolder=" & ccfolder & " ftptempfolder=" & ftptempfolder, False, True)
+        rtupd("qtype=" & qtype & " utqtype=" & utqtype & " rurl=" & rurl & " qfileloc=" & qfileloc & " ftpfileloc=" & ftpfileloc, False, True)
+        rtupd("ftpserv=" & ftpserv & ":" & ftpport & " ftpuser=" & ftpuser & " ftppath=" & ftppath & " ftppasv=" & ftppasv, False, True)
+        rtupd("utftpserv=" & utftpserv & ":" & utftpport & " utftpuser=" & utftpuser & " utftppath=" & utftppath & " utftppasv=" & utftppasv, False, True)
+        rtupd("cscomp=" & cscomp & " cachehtml=" & cachehtml & " useexcep=" & useexcep & " elist=" & elist_touse & " TOsmall=" & TOsmall & " copyfile=" & copyfile & " ignoredir=" & ignoredir, False, True)
+    End Sub
+
 End Class

@@ -296,4 +296,138 @@ Partial Public Class Form1
 
   End Sub
 
+  Public Sub mnuUT2k3m_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUT2k3m.Click
+
+    If mnuUT2k3m.Checked = True Then Exit Sub
+    If IO.File.Exists(uccpath & "\~templist.txt") Then Kill(uccpath & "\~templist.txt")
+    If Not IsNothing(utversion) Then
+      Call writereg()
+    End If
+    utversion = CStr(2)
+    readreg()
+    mnuUT1m.Checked = False
+    mnuUT2k3m.Checked = True
+    mnuU2XMPm.Checked = False
+    mnuUT2k4.Checked = False
+    mnuUT1UZ.Checked = False
+    rtstatus.Clear()
+    mnuUinstall.Enabled = True
+    mnuUList.Enabled = True
+
+  End Sub
+
+  Public Sub mnuUT2k4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUT2k4.Click
+
+    If mnuUT2k4.Checked = True Then Exit Sub
+    If IO.File.Exists(uccpath & "\~templist.txt") Then Kill(uccpath & "\~templist.txt")
+    If Not IsNothing(utversion) Then
+      Call writereg()
+    End If
+    utversion = CStr(4)
+    readreg()
+    mnuUT1m.Checked = False
+    mnuUT2k3m.Checked = False
+    mnuU2XMPm.Checked = False
+    mnuUT2k4.Checked = True
+    mnuUT1UZ.Checked = False
+    rtstatus.Clear()
+    mnuUinstall.Enabled = True
+    mnuUList.Enabled = True
+
+  End Sub
+
+    ' SAVE GLOBALS TO REGISTRY
+    ' The mirror of readreg: the same section and key, the same values.
+    Public Sub writereg()
+        ' Before Form1_Load has ended nothing has been read yet, so saving would overwrite the
+        ' stored settings with empty ones.
+        If Not initgui Then Exit Sub
+        Dim regsec As Object = "TORRATIA2"
+        Dim regini As Object
+        Dim td As New TripleDES
+        Select Case utversion
+            Case 1
+                regini = "UT1LZMA"
+            Case 2
+                regini = "UT2K3"
+            Case 3
+                regini = "U2XMP"
+            Case 4
+                regini = "UT2K4"
+            Case 5
+                regini = "UT1"
+            Case Else
+                Exit Sub
+        End Select
+        If sufprofile <> "" Then regsec = regsec & "_" & sufprofile
+
+        SaveSetting(regsec, "Config", "mode", utversion)
+        ' The passwords are only stored encrypted, as the binary values readreg decrypts.
+        Dim objrk As Microsoft.Win32.RegistryKey
+        objrk = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\VB and VBA Program Settings\" + regsec + "\" & regini)
+        If Not IsNothing(ftppass) Then objrk.SetValue("ftppassb", td.Encrypt(ftppass), Microsoft.Win32.RegistryValueKind.Binary)
+        If Not IsNothing(utftppass) Then objrk.SetValue("utftppassb", td.Encrypt(utftppass), Microsoft.Win32.RegistryValueKind.Binary)
+        objrk.Close()
+
+        SaveSetting(regsec, regini, "ftpsrv", ftpserv)
+        SaveSetting(regsec, regini, "ftpport", ftpport)
+        SaveSetting(regsec, regini, "ftpuser", ftpuser)
+        SaveSetting(regsec, regini, "ftppath", ftppath)
+        SaveSetting(regsec, regini, "ftppromptpw", ftppromptpw)
+        SaveSetting(regsec, regini, "ftppasv", ftppasv)
+        SaveSetting(regsec, regini, "utftpsrv", utftpserv)
+        SaveSetting(regsec, regini, "utftpport", utftpport)
+        SaveSetting(regsec, regini, "utftpuser", utftpuser)
+        SaveSetting(regsec, regini, "utftppath", utftppath)
+        SaveSetting(regsec, regini, "utftppromptpw", utftppromptpw)
+        SaveSetting(regsec, regini, "utftppasv", utftppasv)
+        SaveSetting(regsec, regini, "usepaths", CheckBox2.Checked)
+        SaveSetting(regsec, regini, "copyfile", copyfile)
+        SaveSetting(regsec, regini, "ignoredir", ignoredir)
+        SaveSetting(regsec, regini, "reserver", rurl)
+        SaveSetting(regsec, regini, "uccpath", uccpath)
+        ' As readreg, an unattended run leaves the saved game and compressed folders alone.
+        If Not frmSplash.automated Then
+            SaveSetting(regsec, regini, "mappath", fileloc)
+            SaveSetting(regsec, regini, "uz2path", comppath)
+        End If
+        SaveSetting(regsec, regini, "decomppath", decomppath)
+        SaveSetting(regsec, regini, "recquery", CheckBox1.Checked)
+        SaveSetting(regsec, regini, "casesenv", cscomp)
+        SaveSetting(regsec, regini, "cache", cachehtml)
+        SaveSetting(regsec, regini, "smallcomp", TOsmall)
+        SaveSetting(regsec, regini, "useexcept", useexcep)
+        SaveSetting(regsec, regini, "elistuse", elist_touse)
+        SaveSetting(regsec, regini, "cfolder", cfolder)
+        SaveSetting(regsec, regini, "ftpquery", ftpquery)
+        SaveSetting(regsec, regini, "qtype", qtype)
+        SaveSetting(regsec, regini, "utqtype", utqtype)
+        SaveSetting(regsec, regini, "qfileloc", qfileloc)
+        SaveSetting(regsec, regini, "ccfolder", ccfolder)
+        SaveSetting(regsec, regini, "cdelete", cdelete)
+        SaveSetting(regsec, regini, "chierarchy", chierarchy)
+        SaveSetting(regsec, regini, "coverwrite", coverwrite)
+        SaveSetting(regsec, regini, "ftpfileloc", ftpfileloc)
+        SaveSetting(regsec, regini, "ftptempfolder", ftptempfolder)
+    End Sub
+
+    ''' <summary>
+    ''' "Default" (no profile) first, then each saved profile: a settings section named
+    ''' "TORRATIA2_name".
+    ''' </summary>
+    Public Function parse_profile() As String()
+        Dim profiles As New List(Of String)
+        profiles.Add("Default")
+        Dim objrk As Microsoft.Win32.RegistryKey
+        objrk = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings")
+        If Not IsNothing(objrk) Then
+            For Each section As String In objrk.GetSubKeyNames()
+                ' The name is also kept as a value, since a registry may not keep the case of its keys.
+                If LCase(section).StartsWith("torratia2_") Then profiles.Add(GetSetting(section, "Config", "name", Mid(section, 11)))
+            Next
+            objrk.Close()
+        End If
+        Return profiles.ToArray()
+    End Function
+
 End Class

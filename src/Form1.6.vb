@@ -430,4 +430,292 @@ Partial Public Class Form1
     End Sub
 
 
+    Private Sub mnuUTql_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUTql.Click
+        ' utqtype is set first, so Text1's change is stored as fileloc.
+        utqtype = 1
+        mnuUTql.Checked = True
+        mnuUTqF.Checked = False
+        StatusBar1.Panels(2).Text = "Server: Local"
+        Label1.Text = "Location of files to check (Locally):"
+        Text1.Text = fileloc
+        CheckBox1.Visible = True
+        CheckBox2.Visible = False
+        command2.Visible = True
+    End Sub
+
+    Private Sub mnuUTqF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUTqF.Click
+        utqtype = 2
+        mnuUTql.Checked = False
+        mnuUTqF.Checked = True
+        StatusBar1.Panels(2).Text = "Server: FTP"
+        Label1.Text = "Location of files to check (FTP):"
+        Text1.Text = ftpfileloc
+        CheckBox1.Visible = False
+        CheckBox2.Visible = True
+        command2.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' The FTP twin of filelist: the packages in the game server's FTP folder (and, with "Use
+    ''' recursive FTP Query", every folder below it), each with the remote folder torratia downloads
+    ''' it from. nfiles is a count.
+    ''' </summary>
+    Sub filelist_ftp(ByRef fdata() As String, ByRef dirdata() As String, ByRef nfiles As Integer, ByRef errorflag As String, ByVal ext As String)
+        Dim q As String = "Getting FTP directory listing of " & ftpfileloc & " folder..."
+        rtupd(q, False, True)
+        Dim utftp As New FTPClient
+        Dim paths() As String = {fixslash(ftpfileloc)}
+        Try
+            If utftppasv = True Then
+                utftp.ConnectMode = FTPConnectMode.PASV
+            Else
+                utftp.ConnectMode = FTPConnectMode.ACTIVE
+            End If
+            utftp.RemoteHost = utftpserv
+            utftp.ControlPort = utftpport
+            utftp.Connect()
+            utftp.User(utftpuser)
+            utftp.Password(utftppass)
+        Catch ex As Exception
+            rtupd(ex.Message, True, True)
+            errorflag = "True"
+            Exit Sub
+        End Try
+        If CheckBox2.Checked Then rftpdir(paths(0), utftp, paths)
+        nfiles = 0
+        For Each folder As String In paths
+            For Each entry As FTPFile In utftp.DirDetails(folder)
+                If Not entry.Dir And LCase(entry.Name) Like "*.u*" And Not LCase(entry.Name) Like "*." & ext Then
+                    ReDim Preserve fdata(nfiles)
+                    ReDim Preserve dirdata(nfiles)
+                    fdata(nfiles) = entry.Name
+                    dirdata(nfiles) = folder
+                    nfiles = nfiles + 1
+                End If
+            Next
+        Next
+        utftp.Quit()
+        If nfiles = 0 Then
+            q = "No unreal related files found in " & ftpfileloc
+            rtupd(q, True, True)
+            errorflag = "True"
+        End If
+    End Sub
+
+    Private Function choosefiles(ByVal filter As String, ByVal multiple As Boolean) As String()
+        Dim Dialog As New OpenFileDialog()
+        Dialog.Filter = filter
+        Dialog.Multiselect = multiple
+        If Dialog.ShowDialog = DialogResult.OK Then Return Dialog.FileNames
+        Return New String() {}
+    End Function
+
+    ' Runs uccpath\ucc.exe in uccpath, as frmMD5 does, and returns what it prints.
+    Private Function uccoutput(ByVal args As String) As String
+        Dim p As New Process()
+        p.StartInfo.FileName = uccpath & "\ucc.exe"
+        p.StartInfo.Arguments = args
+        p.StartInfo.UseShellExecute = False
+        p.StartInfo.RedirectStandardOutput = True
+        p.StartInfo.CreateNoWindow = True
+        p.StartInfo.WorkingDirectory = uccpath
+        Try
+            p.Start()
+        Catch ex As Exception
+            rtupd("Your path to ucc.exe isn't valid", False, True)
+            Return ""
+        End Try
+        uccoutput = p.StandardOutput.ReadToEnd
+        p.WaitForExit()
+        p.Close()
+    End Function
+
+    ' Runs "ucc <command>" on each package as torratia does, then moves (or, with copyfile,
+    ' copies) what ucc wrote into destfolder: beside the package when compressing, into ucc's own
+    ' folder when decompressing (suffix "").
+    Private Sub uccfiles(ByVal packages() As String, ByVal command As String, ByVal suffix As String, ByVal destfolder As String)
+        If UBound(packages) < 0 Then Exit Sub
+        disable_items()
+        If Not Directory.Exists(destfolder) Then Directory.CreateDirectory(destfolder)
+        Dim result, destfile As String
+        For Each pkg As String In packages
+            If suffix = "" Then
+                result = uccpath & "\" & Path.GetFileNameWithoutExtension(pkg)
+            Else
+                result = pkg & "." & suffix
+            End If
+            destfile = destfolder & "\" & Path.GetFileName(result)
+            rtupd(Path.GetFileName(pkg) & "....", False, False)
+            ChDir(uccpath)
+            Shell("ucc " & command & " " & Chr(34) & pkg & Chr(34), AppWinStyle.Hide, True)
+            If Not File.Exists(result) Then
+                rtupd("FAIL", False, True)
+                Continue For
+            End If
+            If Not result = destfile Then
+                If File.Exists(destfile) Then Kill(destfile)
+                If copyfile = True Then
+                    File.Copy(result, destfile)
+                    File.Delete(result)
+                Else
+                    File.Move(result, destfile)
+                End If
+            End If
+            rtupd("OK", False, True)
+        Next
+        enable_items()
+    End Sub
+
+    Private Sub MnuCompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuCompress.Click
+        ' Batch Compress Files passes sender "", which lets several files be chosen.
+        Select Case utversion
+            Case 1
+                uccfiles(choosefiles("*.u*|*.u*", TypeOf sender Is String), "LZMACompress", "lzma", comppath)
+            Case 5
+                uccfiles(choosefiles("*.u*|*.u*", TypeOf sender Is String), "compress", "uz", comppath)
+            Case Else
+                uccfiles(choosefiles("*.u*|*.u*", TypeOf sender Is String), "compress", "uz2", comppath)
+        End Select
+    End Sub
+
+    Private Sub mnuDecompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDecompress.Click
+        uccfiles(choosefiles("Compressed files|*.uz2;*.uz;*.lzma", TypeOf sender Is String), "decompress", "", decomppath)
+    End Sub
+
+    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click
+        If frmmd5.IsDisposed = True Then
+            frmmd5 = New frmMD5()
+        End If
+        frmmd5.Show()
+    End Sub
+
+    ' Batch Full MD5 (mastermd5 -f, with the GUID) and Batch Quick MD5 (-q).
+    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click, MenuItem18.Click
+        Dim mode As String = "-q"
+        If sender Is MenuItem17 Then mode = "-f"
+        Dim packages() As String = choosefiles("*.u*|*.u*", True)
+        Dim q, returnedstring As String
+        disable_items()
+        For Each pkg As String In packages
+            returnedstring = uccoutput("mastermd5 " & mode & " " & Chr(34) & pkg & Chr(34))
+            q = Path.GetFileName(pkg)
+            If InStr(returnedstring, "MD5 = [", CompareMethod.Text) = 0 Then
+                rtupd(q & "  FAIL", False, True)
+                Continue For
+            End If
+            q = q & "  MD5: " & Mid(returnedstring, InStr(returnedstring, "MD5 = [", CompareMethod.Text) + 7, 32)
+            If mode = "-f" Then q = q & "  GUID: " & Mid(returnedstring, InStr(returnedstring, "GUID = [", CompareMethod.Text) + 8, 32)
+            rtupd(q, False, True)
+        Next
+        enable_items()
+    End Sub
+
+    ' UMOD Installer (umodunpack -x) and UMOD List Contents (umodunpack -l).
+    Private Sub mnuUinstall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUinstall.Click, mnuUList.Click
+        Dim umod() As String = choosefiles("UMOD files|*.ut2mod;*.ut4mod;*.umod", False)
+        If UBound(umod) < 0 Then Exit Sub
+        disable_items()
+        If sender Is mnuUList Then
+            rtupd("Contents of " & umod(0) & ":", False, True)
+            rtupd(uccoutput("umodunpack -l " & Chr(34) & umod(0) & Chr(34)), False, True)
+        Else
+            rtupd("Installing " & umod(0) & "...", False, True)
+            rtupd(uccoutput("umodunpack -x " & Chr(34) & umod(0) & Chr(34)), False, True)
+        End If
+        enable_items()
+    End Sub
+
+    ' Lists the redirect's files by the current Redirect Query Mode.
+    Private Sub mnuRedirect_list_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirect_list.Click
+        Dim t0, maxi, err1 As Integer
+        Dim ext As String = "uz2"
+        Dim rdata() As String
+        Select Case utversion
+            Case 1
+                ext = "lzma"
+                maxi = -1
+            Case 5
+                ext = "uz"
+                maxi = 1
+        End Select
+        rtupd("Getting file list from redirect server, please wait...", True, True)
+        disable_items()
+        Select Case qtype
+            Case 1
+                get_http(t0, rdata, maxi, ext, err1, cachehtml)
+            Case 2
+                get_ftp(t0, rdata, maxi, ext, err1, cachehtml)
+            Case 3
+                get_local(t0, rdata, maxi, ext, err1, cachehtml)
+        End Select
+        If err1 > 0 Then
+            rtupd("Could not get the redirect file list.", False, True)
+            enable_items()
+            Exit Sub
+        End If
+        For i As Integer = 0 To t0
+            rtupd(rdata(i) & "." & ext, False, True)
+        Next
+        rtupd(t0 + 1 & " files on the redirect server", False, True)
+        enable_items()
+    End Sub
+
+    ' Requests every file of a fresh HTTP listing from the redirect and reports those not served.
+    Private Sub mnuSanityCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSanityCheck.Click
+        Dim t0, maxi, err1, failed As Integer
+        Dim ext As String = "uz2"
+        Dim rdata() As String
+        Dim url As String = rurl
+        Select Case utversion
+            Case 1
+                ext = "lzma"
+                maxi = -1
+            Case 5
+                ext = "uz"
+                maxi = 1
+        End Select
+        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
+        disable_items()
+        get_http(t0, rdata, maxi, ext, err1, False)
+        If err1 > 0 Then
+            enable_items()
+            Exit Sub
+        End If
+        If Strings.Right(url, 1) <> "/" Then url = url & "/"
+        For i As Integer = 0 To t0
+            Try
+                Dim request As Net.WebRequest = Net.WebRequest.Create(url & rdata(i) & "." & ext)
+                request.Method = "HEAD"
+                request.GetResponse().Close()
+            Catch ex As Exception
+                rtupd(rdata(i) & "." & ext & " is not served: " & ex.Message, False, True)
+                failed = failed + 1
+            End Try
+            Application.DoEvents()
+        Next
+        rtupd(t0 + 1 & " files checked, " & failed & " failed.", False, True)
+        enable_items()
+    End Sub
+
+    ' The newest version number is read from the update address, a setting.
+    Private Sub mnuUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUpdate.Click
+        Dim url As String = GetSetting("TORRATIA2", "Global", "UpdateURL", "")
+        If url = "" Then
+            rtupd("No update address set (TORRATIA2\Global\UpdateURL).", False, True)
+            Exit Sub
+        End If
+        disable_items()
+        Try
+            Dim newest As String = Trim(WebClient1.DownloadString(url))
+            If Val(newest) > Val(Versionstr) Then
+                rtupd("TORRATIA version " & newest & " is out, you have " & Versionstr & ".", False, True)
+            Else
+                rtupd("TORRATIA " & Versionstr & " is up to date.", False, True)
+            End If
+        Catch ex As Exception
+            rtupd("Error--" & ex.Message, False, True)
+        End Try
+        enable_items()
+    End Sub
+
 End Class

@@ -7,6 +7,8 @@ Partial Public Class Form1
 #End Region
 
 #Region "Functions"
+    ' The exception list torratia picks for the game version; clean reads it.
+    Dim elist As String
     Public Sub torratia()
         ' Chr(34) is a double quote; it wraps the file path on the ucc command line so paths with
         ' spaces stay one argument.
@@ -17,6 +19,7 @@ Partial Public Class Form1
         Else
             iscached = False
         End If
+        elist = ""
         Dim ext As Object = "compress"
         Dim tounzip As String
         Dim zextra As Integer
@@ -31,58 +34,58 @@ Partial Public Class Form1
                 ext = "LZMACompress"
                 zextra = -1
                 If elist_touse = "Original Content" Then
-                    Dim elist As String = apppath & "\elists\ut1.ini"
+                    elist = apppath & "\elists\ut99\ut1.ini"
                 End If
                 If elist_touse = "Original & Bonus Pack Content" Then
-                    Dim elist As String = apppath & "\elists\ut1&bonuses.ini"
+                    elist = apppath & "\elists\ut99\ut1&bonuses.ini"
                 End If
                 If elist_touse = "Custom (ut1custom.ini)" Then
-                    Dim elist As String = apppath & "\elists\ut1custom.ini"
+                    elist = apppath & "\elists\ut99\ut1custom.ini"
                 End If
             Case "2"
                 tounzip = "uz2"
                 If elist_touse = "Original Content" Then
-                    Dim elist As String = apppath & "\elists\2k3.ini"
+                    elist = apppath & "\elists\UT2003\2k3.ini"
                 End If
                 If elist_touse = "Original & Bonus Pack Content" Then
-                    Dim elist As String = apppath & "\elists\2k3&bonuses.ini"
+                    elist = apppath & "\elists\UT2003\2k3&bonuses.ini"
                 End If
                 If elist_touse = "Custom (2k3custom.ini)" Then
-                    Dim elist As String = apppath & "\elists\2k3custom.ini"
+                    elist = apppath & "\elists\UT2003\2k3custom.ini"
                 End If
             Case "3"
                 tounzip = "uz2"
                 If elist_touse = "Original Content" Then
-                    Dim elist As String = apppath & "\elists\u2xmp.ini"
+                    elist = apppath & "\elists\U2XMP\u2xmp.ini"
                 End If
                 If elist_touse = "Original & Bonus Pack Content" Then
-                    Dim elist As String = apppath & "\elists\u2xmp&bonuses.ini"
+                    elist = apppath & "\elists\U2XMP\u2xmp&bonuses.ini"
                 End If
                 If elist_touse = "Custom (u2xmpcustom.ini)" Then
-                    Dim elist As String = apppath & "\elists\u2xmpcustom.ini"
+                    elist = apppath & "\elists\U2XMP\u2xmpcustom.ini"
                 End If
             Case "4"
                 tounzip = "uz2"
                 If elist_touse = "Original Content" Then
-                    Dim elist As String = apppath & "\elists\2k4.ini"
+                    elist = apppath & "\elists\UT2004\2k4.ini"
                 End If
                 If elist_touse = "Original & Bonus Pack Content" Then
-                    Dim elist As String = apppath & "\elists\2k4&bonuses.ini"
+                    elist = apppath & "\elists\UT2004\2k4&bonuses.ini"
                 End If
                 If elist_touse = "Custom (2k4custom.ini)" Then
-                    Dim elist As String = apppath & "\elists\2k4custom.ini"
+                    elist = apppath & "\elists\UT2004\2k4custom.ini"
                 End If
             Case "5"
                 tounzip = "uz"
                 zextra = 1
                 If elist_touse = "Original Content" Then
-                    Dim elist As String = apppath & "\elists\ut1.ini"
+                    elist = apppath & "\elists\ut99\ut1.ini"
                 End If
                 If elist_touse = "Original & Bonus Pack Content" Then
-                    Dim elist As String = apppath & "\elists\ut1&bonuses.ini"
+                    elist = apppath & "\elists\ut99\ut1&bonuses.ini"
                 End If
                 If elist_touse = "Custom (ut1custom.ini)" Then
-                    Dim elist As String = apppath & "\elists\ut1custom.ini"
+                    elist = apppath & "\elists\ut99\ut1custom.ini"
                 End If
                 'had a empty slot on the list if you couldnt tell :)
             Case Else
@@ -395,5 +398,50 @@ enditall:
         enable_items()
     End Sub
 #End Region
+
+    '/--------------------------------------------------------------------\
+    '|                      REMOVES EXTRA DATA                            |
+    '\--------------------------------------------------------------------/
+    ' Keeps at 0 to scount - 1 only the game-server files that belong on the redirect; bigcount
+    ' is the count removed.
+    Sub clean(ByRef filenames() As String, ByRef bigcount As String, ByRef scount As String, ByRef folderlist() As String)
+        Dim exceptions As New List(Of String)
+        Dim i As Integer, kept As Integer
+        Dim name, folder As String
+        If useexcep And elist <> "" And IO.File.Exists(elist) Then
+            For Each name In IO.File.ReadAllLines(elist)
+                If Trim(name) <> "" Then exceptions.Add(LCase(Trim(name)))
+            Next
+        End If
+        For i = 0 To Val(scount) - 1
+            name = filenames(i)
+            folder = folderlist(i)
+            If exceptions.Contains(LCase(name)) Then Continue For
+            If ignoredir And (LCase(folder) = LCase(cfolder) Or LCase(folder) = LCase(decomppath)) Then Continue For
+            If TOsmall AndAlso IO.File.Exists(folder & "\" & name) AndAlso FileLen(folder & "\" & name) < 4096 Then Continue For
+            ' "*.u*" also finds packages that are already compressed.
+            If LCase(name) Like "*.uz" Or LCase(name) Like "*.uz2" Then Continue For
+            ' get_http upper-cases the redirect names when the compare is not case-sensitive.
+            If qtype = 1 And cscomp = False Then name = UCase(name)
+            filenames(kept) = name
+            folderlist(kept) = folder
+            kept = kept + 1
+        Next
+        bigcount = Val(scount) - kept
+        scount = kept
+    End Sub
+
+    ' Turns off what starts work, so that no second run starts in the middle of one.
+    Sub disable_items()
+        For Each item As Object In New Object() {command1, command5, mnuTORRATIA, mnuConfigMain, MenuItem25, MenuItem7, ComboBox1}
+            item.Enabled = False
+        Next
+    End Sub
+
+    Sub enable_items()
+        For Each item As Object In New Object() {command1, command5, mnuTORRATIA, mnuConfigMain, MenuItem25, MenuItem7, ComboBox1}
+            item.Enabled = True
+        Next
+    End Sub
 
 End Class

@@ -210,4 +210,10 @@ Partial Public Class Form1
 	End Sub
 
 	Private Delegate Sub SetTextCallback(ByVal text As String)
+	' Shows the progress of an FTP transfer; ftp() clears the panel at its end.
+	Sub ftpupd(ByVal sender As Object, ByVal e As BytesTransferredEventArgs)
+		StatusBar1.Panels(1).Text = "FTP: " & e.ByteCount & " bytes"
+		Application.DoEvents()
+	End Sub
+
 End Class

@@ -34,11 +34,13 @@ Public Class frmSplash
             myleft = 1
         End If
 
+        ' Shown first, so that neither the centred start position nor the form's scaling on load
+        ' changes the saved place and size.
+        f.Visible = True
         f.Top = mytop
         f.Left = myleft
         f.Height = myheight
         f.Width = mywidth
-        f.Visible = True
         If CheckBox1.Checked Then
             SaveSetting("TORRATIA2", "Global", "HideDisc", "True")
         End If
