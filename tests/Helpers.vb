@@ -38,16 +38,18 @@ Public Module Helpers
     End Function
 
     ' Starts the program as a user does, with no saved settings: the agreement, then I Agree.
-    Public Function start() As Form1
+    Public Function start(Optional ByVal anew As Boolean = True) As Form1
         For Each section As String In New String() {"TORRATIA2", "TORRATIA2_LAN"}
             Try
-                DeleteSetting(section)
+                If anew Then DeleteSetting(section)
             Catch ex As ArgumentException
             End Try
         Next
         Dim splash As New frmSplash
         splash.Show()
         splash.Button1.PerformClick()
+        ' The test runner is the process here, so the program's folder is this one.
+        Form1.apppath = AppDomain.CurrentDomain.BaseDirectory
         Return Application.OpenForms.OfType(Of Form1)().Last()
     End Function
 
