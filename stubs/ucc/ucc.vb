@@ -7,8 +7,8 @@ Imports System.Text
 
 Module ucc
 
-    ' The folder ucc.exe stands in: the game's System folder.
-    ReadOnly sysfolder As String = AppDomain.CurrentDomain.BaseDirectory
+    ' The folder ucc.exe stands in: the game's System folder (started as "…\System\ucc.exe" too).
+    ReadOnly sysfolder As String = Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location.Replace("\"c, "/"c))
 
     Function Main(ByVal args() As String) As Integer
         If args.Length < 2 Then
@@ -84,7 +84,7 @@ Module ucc
         End If
         Dim pos As Integer = BitConverter.ToInt32(data, trailer + 4)
         Dim count As Integer = CompactIndex(data, pos)
-        Dim game As String = Path.GetDirectoryName(sysfolder.TrimEnd(Path.DirectorySeparatorChar))
+        Dim game As String = Path.GetDirectoryName(sysfolder)
         For i As Integer = 1 To count
             Dim length As Integer = CompactIndex(data, pos)
             Dim name As String = Encoding.ASCII.GetString(data, pos, length).TrimEnd(Chr(0))
