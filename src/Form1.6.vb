@@ -625,11 +625,14 @@ Partial Public Class Form1
         enable_items()
     End Sub
 
-    ' Lists the redirect's files by the current Redirect Query Mode.
-    Private Sub mnuRedirect_list_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirect_list.Click
-        Dim t0, maxi, err1 As Integer
+    ' Redirect File List lists the redirect's files by the current Redirect Query Mode; Sanity
+    ' Check (offered for HTTP only) gets the listing afresh and requests each file from the
+    ' redirect, reporting those it does not serve.
+    Private Sub mnuRedirect_list_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirect_list.Click, mnuSanityCheck.Click
+        Dim t0, maxi, err1, failed As Integer
         Dim ext As String = "uz2"
         Dim rdata() As String
+        Dim url As String = rurl
         Select Case utversion
             Case 1
                 ext = "lzma"
@@ -638,6 +641,7 @@ Partial Public Class Form1
                 ext = "uz"
                 maxi = 1
         End Select
+        If sender Is mnuSanityCheck And File.Exists(uccpath & "\~templist.txt") Then Kill(uccpath & "\~templist.txt")
         rtupd("Getting file list from redirect server, please wait...", True, True)
         disable_items()
         Select Case qtype
@@ -653,36 +657,12 @@ Partial Public Class Form1
             enable_items()
             Exit Sub
         End If
-        For i As Integer = 0 To t0
-            rtupd(rdata(i) & "." & ext, False, True)
-        Next
-        rtupd(t0 + 1 & " files on the redirect server", False, True)
-        enable_items()
-    End Sub
-
-    ' Requests every file of a fresh HTTP listing from the redirect and reports those not served.
-    Private Sub mnuSanityCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSanityCheck.Click
-        Dim t0, maxi, err1, failed As Integer
-        Dim ext As String = "uz2"
-        Dim rdata() As String
-        Dim url As String = rurl
-        Select Case utversion
-            Case 1
-                ext = "lzma"
-                maxi = -1
-            Case 5
-                ext = "uz"
-                maxi = 1
-        End Select
-        If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
-        disable_items()
-        get_http(t0, rdata, maxi, ext, err1, False)
-        If err1 > 0 Then
-            enable_items()
-            Exit Sub
-        End If
         If Strings.Right(url, 1) <> "/" Then url = url & "/"
         For i As Integer = 0 To t0
+            If sender Is mnuRedirect_list Then
+                rtupd(rdata(i) & "." & ext, False, True)
+                Continue For
+            End If
             Try
                 Dim request As Net.WebRequest = Net.WebRequest.Create(url & rdata(i) & "." & ext)
                 request.Method = "HEAD"
@@ -693,7 +673,11 @@ Partial Public Class Form1
             End Try
             Application.DoEvents()
         Next
-        rtupd(t0 + 1 & " files checked, " & failed & " failed.", False, True)
+        If sender Is mnuRedirect_list Then
+            rtupd(t0 + 1 & " files on the redirect server", False, True)
+        Else
+            rtupd(t0 + 1 & " files checked, " & failed & " failed.", False, True)
+        End If
         enable_items()
     End Sub
 
