@@ -15,7 +15,7 @@ ftp=$!
 http=$!
 trap 'kill $ftp $http 2>/dev/null; rm -rf "$work"' EXIT
 sleep 2
-export HOME=$work/home MONO_IOMAP=all PATH=$top/stubs/bin:$PATH COMSPEC=$top/stubs/cmd/bin/Debug/net48/cmd.exe
+export HOME=$work/home MONO_IOMAP=all PATH=$top/stubs/path:$PATH COMSPEC=$top/stubs/cmd/bin/Debug/net48/cmd.exe
 set +e
 # A window manager, so that a shown window is activated as on a desktop.
 xvfb-run -a -s "-screen 0 1024x768x24" sh -c 'openbox & sleep 1; mono "$0" tests/bin/Debug/net48/TORRATIA.Tests.dll -parallel none -noshadow' "$runner" | tee "$work/out.txt"
