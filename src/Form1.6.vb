@@ -476,25 +476,25 @@ Partial Public Class Form1
             utftp.Connect()
             utftp.User(utftpuser)
             utftp.Password(utftppass)
+            If CheckBox2.Checked Then rftpdir(paths(0), utftp, paths)
+            nfiles = 0
+            For Each folder As String In paths
+                For Each entry As FTPFile In utftp.DirDetails(folder)
+                    If Not entry.Dir And LCase(entry.Name) Like "*.u*" And Not LCase(entry.Name) Like "*." & ext Then
+                        ReDim Preserve fdata(nfiles)
+                        ReDim Preserve dirdata(nfiles)
+                        fdata(nfiles) = entry.Name
+                        dirdata(nfiles) = folder
+                        nfiles = nfiles + 1
+                    End If
+                Next
+            Next
+            utftp.Quit()
         Catch ex As Exception
             rtupd(ex.Message, True, True)
             errorflag = "True"
             Exit Sub
         End Try
-        If CheckBox2.Checked Then rftpdir(paths(0), utftp, paths)
-        nfiles = 0
-        For Each folder As String In paths
-            For Each entry As FTPFile In utftp.DirDetails(folder)
-                If Not entry.Dir And LCase(entry.Name) Like "*.u*" And Not LCase(entry.Name) Like "*." & ext Then
-                    ReDim Preserve fdata(nfiles)
-                    ReDim Preserve dirdata(nfiles)
-                    fdata(nfiles) = entry.Name
-                    dirdata(nfiles) = folder
-                    nfiles = nfiles + 1
-                End If
-            Next
-        Next
-        utftp.Quit()
         If nfiles = 0 Then
             q = "No unreal related files found in " & ftpfileloc
             rtupd(q, True, True)
