@@ -535,6 +535,10 @@ Partial Public Class Form1
     ' folder when decompressing (suffix "").
     Private Sub uccfiles(ByVal packages() As String, ByVal command As String, ByVal suffix As String, ByVal destfolder As String)
         If UBound(packages) < 0 Then Exit Sub
+        If Not File.Exists(uccpath & "\ucc.exe") Then
+            rtupd("Your path to ucc.exe isn't valid", True, True)
+            Exit Sub
+        End If
         disable_items()
         If Not Directory.Exists(destfolder) Then Directory.CreateDirectory(destfolder)
         Dim result, destfile As String
