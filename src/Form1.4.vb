@@ -218,6 +218,8 @@ Partial Public Class Form1
             rtstatus.AppendText(msg)
         Else
             ' clear = True replaces the whole log with msg instead of appending.
+            ' Mono's TextBox fails on replacing text with lines selected, so the selection goes first.
+            rtstatus.SelectionLength = 0
             rtstatus.Text = msg
         End If
         If addcrlf = True Then

@@ -397,7 +397,8 @@ Partial Public Class Form1
         ' matches the local "CTF-Face.unr".
         For i = 0 To t0
             For j = 0 To t1 - 1
-                If rdata(i) = t1data(j) Then
+                ' As in torratia, upper-cased HTTP names also match by the local name's upper case.
+                If rdata(i) = t1data(j) Or (qtype = 1 And cscomp = False And rdata(i) = UCase(t1data(j))) Then
                     exist = True
                     Exit For
                 End If
@@ -532,7 +533,8 @@ Partial Public Class Form1
 
     ' Runs "ucc <command>" on each package as torratia does, then moves (or, with copyfile,
     ' copies) what ucc wrote into destfolder: beside the package when compressing, into ucc's own
-    ' folder when decompressing (suffix "").
+    ' folder when decompressing (suffix ""). A package that was there before ucc ran stays and
+    ' is copied.
     Private Sub uccfiles(ByVal packages() As String, ByVal command As String, ByVal suffix As String, ByVal destfolder As String)
         If UBound(packages) < 0 Then Exit Sub
         If Not File.Exists(uccpath & "\ucc.exe") Then
@@ -550,6 +552,7 @@ Partial Public Class Form1
             End If
             destfile = destfolder & "\" & Path.GetFileName(result)
             rtupd(Path.GetFileName(pkg) & "....", False, False)
+            Dim existed As Boolean = File.Exists(result)
             ChDir(uccpath)
             Shell("ucc " & command & " " & Chr(34) & pkg & Chr(34), AppWinStyle.Hide, True)
             If Not File.Exists(result) Then
@@ -558,9 +561,9 @@ Partial Public Class Form1
             End If
             If Not result = destfile Then
                 If File.Exists(destfile) Then Kill(destfile)
-                If copyfile = True Then
+                If copyfile = True Or existed Then
                     File.Copy(result, destfile)
-                    File.Delete(result)
+                    If Not existed Then File.Delete(result)
                 Else
                     File.Move(result, destfile)
                 End If
@@ -631,12 +634,13 @@ Partial Public Class Form1
 
     ' Redirect File List lists the redirect's files by the current Redirect Query Mode; Sanity
     ' Check (offered for HTTP only) gets the listing afresh and requests each file from the
-    ' redirect, reporting those it does not serve.
+    ' redirect, reporting those it does not serve. Both keep the names as the server sends them.
     Private Sub mnuRedirect_list_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirect_list.Click, mnuSanityCheck.Click
         Dim t0, maxi, err1, failed As Integer
         Dim ext As String = "uz2"
         Dim rdata() As String
         Dim url As String = rurl
+        Dim keepcase As Boolean = cscomp
         Select Case utversion
             Case 1
                 ext = "lzma"
@@ -650,7 +654,9 @@ Partial Public Class Form1
         disable_items()
         Select Case qtype
             Case 1
+                cscomp = True
                 get_http(t0, rdata, maxi, ext, err1, cachehtml)
+                cscomp = keepcase
             Case 2
                 get_ftp(t0, rdata, maxi, ext, err1, cachehtml)
             Case 3
@@ -694,7 +700,7 @@ Partial Public Class Form1
         End If
         disable_items()
         Try
-            Dim newest As String = Trim(WebClient1.DownloadString(url))
+            Dim newest As String = WebClient1.DownloadString(url).Trim()
             If Val(newest) > Val(Versionstr) Then
                 rtupd("TORRATIA version " & newest & " is out, you have " & Versionstr & ".", False, True)
             Else

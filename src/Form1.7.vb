@@ -201,7 +201,9 @@ Partial Public Class Form1
             If filenames(i) <> "" Then
                 Dim found As Object = False
                 For s = 0 To dllcount
-                    If filenames(i) = bigdll(s) Then
+                    ' get_http upper-cases the redirect names when the compare is not
+                    ' case-sensitive, so a name then also matches by its upper-case form.
+                    If filenames(i) = bigdll(s) Or (qtype = 1 And cscomp = False And UCase(filenames(i)) = bigdll(s)) Then
                         dc = dc + 1
                         found = True
                         Exit For '# found dll
@@ -421,8 +423,6 @@ enditall:
             If TOsmall AndAlso IO.File.Exists(folder & "\" & name) AndAlso FileLen(folder & "\" & name) < 4096 Then Continue For
             ' "*.u*" also finds packages that are already compressed.
             If LCase(name) Like "*.uz" Or LCase(name) Like "*.uz2" Then Continue For
-            ' get_http upper-cases the redirect names when the compare is not case-sensitive.
-            If qtype = 1 And cscomp = False Then name = UCase(name)
             filenames(kept) = name
             folderlist(kept) = folder
             kept = kept + 1

@@ -20,6 +20,8 @@ Public Class ExtrasTests
         For Each name As String In {"DM-One", "DM-Two", "DM-Three"}
             Assert.True(IO.File.Exists(Path.Combine(game, "Compressed", name & ".ut2.uz2")), name)
         Next
+        ' The game's own package of that name stays in System.
+        IO.File.Copy(Path.Combine(game, "Maps", "DM-One.ut2"), Path.Combine(game, "System", "DM-One.ut2"))
         answer(Path.Combine(game, "Compressed", "DM-One.ut2.uz2"), "Open")
         f.mnuDecompress.PerformClick()
         answer(Nothing, "OK")
@@ -28,6 +30,7 @@ Public Class ExtrasTests
         For Each name As String In {"DM-One", "DM-Two"}
             Assert.Equal(IO.File.ReadAllBytes(Path.Combine(game, "Maps", name & ".ut2")), IO.File.ReadAllBytes(Path.Combine(game, "Decompressed", name & ".ut2")))
         Next
+        Assert.True(IO.File.Exists(Path.Combine(game, "System", "DM-One.ut2")))
         Assert.DoesNotContain("FAIL", f.rtstatus.Text)
     End Sub
 

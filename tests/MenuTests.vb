@@ -98,6 +98,7 @@ Public Class MenuTests
         Process.Start("ln", "-s missing " & Path.Combine(folder, "DM-Broken.ut2.uz2")).WaitForExit()
         Dim f As Form1 = configure(start(), newgame())
         f.Text2.Text = httpurl & "sanity/"
+        Form1.cscomp = False
         f.mnuRedirect_list.PerformClick()
         Assert.Contains("DM-Served.ut2.uz2", f.rtstatus.Text)
         Assert.Contains("2 files on the redirect server", f.rtstatus.Text)
@@ -111,10 +112,10 @@ Public Class MenuTests
         Dim f As Form1 = start()
         f.mnuUpdate.PerformClick()
         Assert.Contains("No update address set", f.rtstatus.Text)
-        IO.File.WriteAllText(Path.Combine(httproot, "version.txt"), "3.10")
+        IO.File.WriteAllText(Path.Combine(httproot, "version.txt"), "3.10" & vbLf)
         SaveSetting("TORRATIA2", "Global", "UpdateURL", httpurl & "version.txt")
         f.mnuUpdate.PerformClick()
-        Assert.Contains("TORRATIA version 3.10 is out", f.rtstatus.Text)
+        Assert.Contains("TORRATIA version 3.10 is out, you have 3.02.", f.rtstatus.Text)
     End Sub
 
     <Fact>
@@ -123,11 +124,20 @@ Public Class MenuTests
         Assert.True(IO.File.Exists(Path.Combine(Form1.apppath, "Help", "TORRATIA Readme.htm")))
         f.MenuItem3.PerformClick()
         Form1.ftppass = "secret1"
-        f.MenuItem24.PerformClick()
+        For i As Integer = 1 To 5
+            f.MenuItem24.PerformClick()
+        Next
         Assert.Contains("uccpath=" & Form1.uccpath, f.rtstatus.Text)
         Assert.DoesNotContain("secret1", f.rtstatus.Text)
         f.MenuItem4.PerformClick()
         Assert.Contains("3.02", Application.OpenForms.OfType(Of frmAbout)().Single().Label1.Text)
+        ' Lines of the status text are selected and scrolled to, as a user does.
+        f.Activate()
+        Application.DoEvents()
+        f.rtstatus.Focus()
+        f.rtstatus.Select(10, 300)
+        f.rtstatus.ScrollToCaret()
+        Application.DoEvents()
         f.Label3.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.Label3, {EventArgs.Empty})
         Assert.Equal(vbCrLf, f.rtstatus.Text)
     End Sub

@@ -97,17 +97,18 @@ Public Class QueryTests
     End Sub
 
     <Fact>
-    Public Sub CleanUpperCasesTheNamesOnlyForACaseInsensitiveHttpQuery()
-        Dim f As Form1 = configure(start(), newgame())
-        Dim names() As String = {"DM-Mixed.ut2"}
-        Dim folders() As String = {"/game/Maps"}
+    Public Sub CaseInsensitiveHttpQueryAndCleanerMatchByUpperCaseAndKeepTheNames()
+        Dim game As String = newgame("Maps/DM-Here.ut2", "Maps/DM-New.ut2")
+        write(Path.Combine(httproot, "case", "dm-here.ut2.uz2"), 100)
+        Dim f As Form1 = configure(start(), game)
+        f.Text2.Text = httpurl & "case/"
+        f.Check1.Checked = True
         Form1.cscomp = False
-        Form1.qtype = 3
-        f.clean(names, "", "1", folders)
-        Assert.Equal("DM-Mixed.ut2", names(0))
-        Form1.qtype = 1
-        f.clean(names, "", "1", folders)
-        Assert.Equal("DM-MIXED.UT2", names(0))
+        f.command1.PerformClick()
+        Assert.Contains("Files missing on redirect server:" & vbCrLf & "DM-New.ut2" & vbCrLf & "===", f.rtstatus.Text)
+        Assert.Equal({"DM-New.ut2.uz2"}, Directory.GetFiles(Path.Combine(game, "Compressed")).Select(Function(p) Path.GetFileName(p)).ToArray())
+        f.MenuItem15.PerformClick()
+        Assert.Contains("Found 0 files on the redirect that aren't used locally", f.rtstatus.Text)
     End Sub
 
     <Fact>
@@ -122,6 +123,12 @@ Public Class QueryTests
         f.MenuItem15.PerformClick()
         Assert.Contains("Files on redirect, but missing locally:" & vbCrLf & "DM-Unused.ut2.uz2" & vbCrLf & "===", f.rtstatus.Text)
         Assert.Contains("Found 1 files on the redirect that aren't used locally", f.rtstatus.Text)
+        ' A recursive listing of a folder that does not exist finds nothing.
+        f.CheckBox1.Checked = True
+        f.Text1.Text = Path.Combine(game, "Gone")
+        f.MenuItem15.PerformClick()
+        Assert.Contains("No unreal related files found locally!", f.rtstatus.Text)
+        Assert.False(IO.File.Exists(Path.Combine(game, "System", "~RSClist.bat")))
     End Sub
 
 End Class

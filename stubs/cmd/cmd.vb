@@ -13,9 +13,12 @@ Module cmd
             If dir.Success Then
                 Dim found As New List(Of String)
                 Dim pattern As New Regex("^" & Regex.Escape(dir.Groups(2).Value.Replace("%%", "%")).Replace("\*", ".*").Replace("\?", ".") & "$", RegexOptions.IgnoreCase)
-                For Each f As String In Directory.GetFiles(dir.Groups(1).Value.Replace("%%", "%"), "*", SearchOption.AllDirectories)
-                    If pattern.IsMatch(Path.GetFileName(f)) Then found.Add(f)
-                Next
+                ' A folder that does not exist gives an empty list, as cmd's dir does.
+                If Directory.Exists(dir.Groups(1).Value.Replace("%%", "%")) Then
+                    For Each f As String In Directory.GetFiles(dir.Groups(1).Value.Replace("%%", "%"), "*", SearchOption.AllDirectories)
+                        If pattern.IsMatch(Path.GetFileName(f)) Then found.Add(f)
+                    Next
+                End If
                 File.WriteAllLines(dir.Groups(3).Value.Replace("%%", "%"), found)
             ElseIf del.Success Then
                 File.Delete(del.Groups(1).Value.Replace("%%", "%"))
