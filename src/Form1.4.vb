@@ -58,9 +58,9 @@ Partial Public Class Form1
             If cacheans = True Then
                 FileOpen(1, uccpath & "\~templist.txt", OpenMode.Output)
                 PrintLine(1, WebPage)
-                rtupd("File listing cached.", False)
-
+                ' Closed before rtupd, which opens file number 1 for the log in automated runs.
                 FileClose(1)
+                rtupd("File listing cached.", False)
             End If
 
         End If
@@ -112,10 +112,11 @@ Partial Public Class Form1
                             Exit Do
                         End If
                     Loop
+                    ' The first pass decodes every &amp;, and each pass the next % escape after
+                    ' the last one decoded, so a "%" that %25 gave is not read as an escape.
+                    pos = 1
                     Do
-                        ' Each pass of this loop decodes at most the first &amp; and the first %
-                        ' escape.
-                        If InStr(1, mdata(tcount), "&amp;", CompareMethod.Text) <> 0 Then
+                        While InStr(1, mdata(tcount), "&amp;", CompareMethod.Text) <> 0
                             pos1 = InStr(1, mdata(tcount), "&amp;", CompareMethod.Text)
                             clength = Mid(mdata(tcount), pos1, 5)
                             done = mdata(tcount)
@@ -123,9 +124,9 @@ Partial Public Class Form1
                             ' Drops the 5-character entity: "a&amp;b" has length 7 and pos1 2,
                             ' giving "a" & "&" & Right(…, 1) = "a&b".
                             mdata(tcount) = Strings.Left(done, pos1 - 1) & "&" & Strings.Right(done, Len(done) - 4 - pos1)
-                        End If
-                        If InStr(1, mdata(tcount), "%", CompareMethod.Text) <> 0 Then
-                            pos1 = InStr(1, mdata(tcount), "%", CompareMethod.Text)
+                        End While
+                        If InStr(pos, mdata(tcount), "%", CompareMethod.Text) <> 0 Then
+                            pos1 = InStr(pos, mdata(tcount), "%", CompareMethod.Text)
                             clength = Mid(mdata(tcount), pos1, 3)
                             done = mdata(tcount)
                             ' The escapes are matched in lower case, so %5D and %5d give the same
@@ -168,6 +169,7 @@ Partial Public Class Form1
                             ' Drops the 3-character escape: "a%20b" has length 5 and pos1 2,
                             ' giving "a" & " " & "b".
                             mdata(tcount) = Strings.Left(done, pos1 - 1) & [cchar] & Strings.Right(done, Len(done) - 2 - pos1)
+                            pos = pos1 + Len([cchar])
                             If when2 = False Then
                                 Continue Do
                             Else
@@ -245,6 +247,8 @@ Partial Public Class Form1
             form3 = New Form3
         End If
         form3.Show()
+        ' A settings window that is still open keeps its items, so they are not added twice.
+        form3.ComboBox1.Items.Clear()
         form3.Text1.Text = uccpath
         form3.Text2.Text = comppath
         form3.text3.Text = cfolder

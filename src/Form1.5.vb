@@ -145,6 +145,7 @@ Partial Public Class Form1
         On Error Resume Next
         ftppassb = objrk.GetValue("ftppassb")
         utftppassb = objrk.GetValue("utftppassb")
+        objrk.Close()
         On Error GoTo 0
         ' Only stored bytes replace ftppass. Without them it keeps the edition default set above.
         If Not IsNothing(ftppassb) Then
@@ -188,6 +189,7 @@ Partial Public Class Form1
         regUCC = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(instvalue, False)
         Dim MyVal As Object
         MyVal = regUCC.GetValue(valuetou)
+        regUCC.Close()
         Err.Clear()
         On Error GoTo 0
         ' Nothing compares equal to "", so a missing registry value falls back to the saved or

@@ -49,6 +49,7 @@ Partial Public Class Form1
         Catch ex As Exception
             Dim tque As String = ex.Message
             rtupd(tque, False, True)
+            If ftpc.IsConnected Then ftpc.Quit()
             ' Returning here leaves tcount and mdata as the caller passed them, so callers must
             ' check errflag before reading them.
             errflag = 1
@@ -75,7 +76,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
-        Shell("explorer " & apppath & "\Help\TORRATIA Readme.htm")
+        Shell("explorer """ & apppath & "\Help\TORRATIA Readme.htm""")
     End Sub
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
@@ -493,6 +494,7 @@ Partial Public Class Form1
             utftp.Quit()
         Catch ex As Exception
             rtupd(ex.Message, True, True)
+            If utftp.IsConnected Then utftp.Quit()
             errorflag = "True"
             Exit Sub
         End Try

@@ -277,23 +277,30 @@ Partial Public Class Form1
                             Else
                                 utftp.ConnectMode = EnterpriseDT.Net.Ftp.FTPConnectMode.ACTIVE
                             End If
-                            .Connect()
-                            .User(utftpuser)
-                            .Password(utftppass)
-                            ' Binary mode keeps the package bytes unchanged; ASCII mode could
-                            ' translate line endings.
-                            .TransferType = EnterpriseDT.Net.Ftp.FTPTransferType.BINARY
-                            utftp.ChDir(folderlist(toup(i)))
+                            Try
+                                .Connect()
+                                .User(utftpuser)
+                                .Password(utftppass)
+                                ' Binary mode keeps the package bytes unchanged; ASCII mode could
+                                ' translate line endings.
+                                .TransferType = EnterpriseDT.Net.Ftp.FTPTransferType.BINARY
+                                utftp.ChDir(folderlist(toup(i)))
 
-                            ChDir(uccpath)
-                            rtupd("Downloading " & filenames(toup(i)), False, True)
-                            Dim tempname As String = filenames(toup(i))
-                            .Get(uccpath & "\" & filenames(toup(i)), filenames(toup(i)))
-                            ' Compression now reads the downloaded copy in uccpath; that copy is
-                            ' deleted at the end of this pass.
-                            folderlist(toup(i)) = uccpath
+                                ChDir(uccpath)
+                                rtupd("Downloading " & filenames(toup(i)), False, True)
+                                Dim tempname As String = filenames(toup(i))
+                                .Get(uccpath & "\" & filenames(toup(i)), filenames(toup(i)))
+                                ' Compression now reads the downloaded copy in uccpath; that copy is
+                                ' deleted at the end of this pass.
+                                folderlist(toup(i)) = uccpath
 
-                            utftp.Quit()
+                                utftp.Quit()
+                            Catch ex As Exception
+                                ' folderlist still names the server's folder, so no copy is found to
+                                ' compress and the file is reported as FAIL.
+                                rtupd(ex.Message, False, True)
+                                If utftp.IsConnected Then utftp.Quit()
+                            End Try
                         End With
 
                     End If

@@ -88,6 +88,7 @@ Partial Public Class Form1
 			rtupd("OK", False, True)
 		Catch ex As Exception
 			rtupd(ex.Message, False, True)
+			If ftph.IsConnected Then ftph.Quit()
 			enable_items()
 			StatusBar1.Panels(1).Text = ""
 			Exit Sub
@@ -113,7 +114,14 @@ Partial Public Class Form1
 			rtupd("Uploading " & temp(count) & " (" & itemprogress & ")", False, False)
 			
 			' The remote name has no folder part, so the file lands in the folder set by ChDir.
-			ftph.Put(comppath & "\" & temp(count), temp(count))
+			' A failed upload is reported and the others are still sent.
+			Try
+				ftph.Put(comppath & "\" & temp(count), temp(count))
+			Catch ex As Exception
+				rtupd(" FAIL: " & ex.Message, False, True)
+				successful = False
+				Continue For
+			End Try
 			
 			uploadedsize = uploadedsize + FileLen(comppath & "\" & temp(count))
 			ProgressBar1.Value = uploadedsize

@@ -128,7 +128,7 @@ nopath:
     ''' <summary>
     ''' Maps the game version and the combo box text to an ini file under apppath\elists. The text
     ''' must match one of these labels exactly, and the custom labels differ for each version.
-    ''' Versions other than 1 to 4 do nothing.
+    ''' Versions other than 1 to 4, and a text that matches no label, do nothing.
     ''' </summary>
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim e_list As Object
@@ -183,6 +183,7 @@ nopath:
             Case Else
                 Exit Sub
         End Select
+        If IsNothing(e_list) Then Exit Sub
         If File.Exists(e_list) = False Then
             Dim response As Object
             response = MsgBox("Exception list doesn't exist, would you like to create it?", MsgBoxStyle.YesNo, "Create elist")

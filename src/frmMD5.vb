@@ -56,12 +56,23 @@ Public Class frmMD5
             p.StartInfo = pi
             p.StartInfo.CreateNoWindow = True
             p.StartInfo.WorkingDirectory = saveCodeBase
-            p.Start()
-            p.WaitForExit()
+            Try
+                p.Start()
+            Catch ex As Exception
+                rtb1.Text = "Your path to ucc.exe isn't valid"
+                Exit Sub
+            End Try
+            ' Read before waiting, so that ucc never blocks on a full output pipe.
             returnedstring = p.StandardOutput.ReadToEnd
+            p.WaitForExit()
             p.Close()
             ' "MD5 = [" is 7 characters, so +7 lands on the first of the 32 hash characters.
             position = InStr(returnedstring, "MD5 = [", CompareMethod.Text)
+            ' Without it ucc failed: what it printed is shown instead of a check.
+            If position = 0 Then
+                rtb1.Text = returnedstring
+                Exit Sub
+            End If
             MD5 = Mid(returnedstring, position + 7, 32)
         End If
         If calllen Then

@@ -85,7 +85,8 @@ Public Class frmSplash
             If InStr(x, "ut1lzma", CompareMethod.Text) <> 0 Then automode = "1" 'lzma
             If InStr(x, "u2xmp", CompareMethod.Text) <> 0 Then automode = "3"
             If InStr(x, "ftp", CompareMethod.Text) <> 0 Then autoftp = True
-            If System.IO.Directory.Exists(y(UBound(y))) Then
+            ' The folders come as the last two arguments, so a single argument names none.
+            If UBound(y) > 0 AndAlso System.IO.Directory.Exists(y(UBound(y))) Then
                 z = UBound(y)
                 Form1.fileloc = y(z - 1)
                 Form1.comppath = y(z)

@@ -45,6 +45,10 @@ Public Class ExtrasTests
         tool.TextBox3.Text = package
         tool.Button1.PerformClick()
         Assert.Equal(md5, tool.TextBox1.Text)
+        Form1.uccpath = game
+        tool.Button1.PerformClick()
+        Assert.Equal("Your path to ucc.exe isn't valid", tool.rtb1.Text)
+        Form1.uccpath = Path.Combine(game, "System")
         answer(package, "Open")
         f.MenuItem17.PerformClick()
         Assert.Contains("Sum.u  MD5: " & md5 & "  GUID: ", f.rtstatus.Text)

@@ -82,6 +82,7 @@ Public Module Helpers
     End Sub
 
     Public Sub closeall()
+        answers.Clear()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next

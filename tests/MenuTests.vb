@@ -17,6 +17,12 @@ Public Class MenuTests
         Assert.Contains("All files processed successfully", f.rtstatus.Text)
         Assert.True(IO.File.Exists(Path.Combine(ftproot, "upload1", "DM-Up.ut2.uz2")))
         Assert.True(IO.File.Exists(Path.Combine(game, "Compressed", "DM-Up.ut2.uz2")))
+        ' The server refuses the write: a folder there has the file's name.
+        ftpsettings("upload2")
+        Directory.CreateDirectory(Path.Combine(ftproot, "upload2", "DM-Up.ut2.uz2"))
+        f.command5.PerformClick()
+        Assert.Contains("One or more uploads produced an error", f.rtstatus.Text)
+        Assert.True(f.command5.Enabled)
     End Sub
 
     <Fact>
@@ -121,8 +127,20 @@ Public Class MenuTests
     <Fact>
     Public Sub HelpPrintDebugAboutAndStatusLabel()
         Dim f As Form1 = configure(start(), newgame())
-        Assert.True(IO.File.Exists(Path.Combine(Form1.apppath, "Help", "TORRATIA Readme.htm")))
+        ' An explorer that notes the arguments it is given.
+        Dim bin As String = newfolder()
+        IO.File.WriteAllText(Path.Combine(bin, "explorer"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" >""$0.args""" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "explorer")).WaitForExit()
+        Dim searchpath As String = Environ("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & searchpath)
         f.MenuItem3.PerformClick()
+        Environment.SetEnvironmentVariable("PATH", searchpath)
+        Dim args As String = Path.Combine(bin, "explorer.args")
+        For i As Integer = 1 To 50
+            If IO.File.Exists(args) AndAlso IO.File.ReadAllText(args).EndsWith(vbLf) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal({Form1.apppath & "\Help\TORRATIA Readme.htm"}, IO.File.ReadAllLines(args))
         Form1.ftppass = "secret1"
         For i As Integer = 1 To 5
             f.MenuItem24.PerformClick()

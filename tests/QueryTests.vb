@@ -47,6 +47,10 @@ Public Class QueryTests
         write(Path.Combine(ftproot, "server1", "System", "Remote.u"), 6000)
         write(Path.Combine(ftproot, "server1", "System", "Remote.u.uz2"), 60)
         write(Path.Combine(httproot, "Remote.u.uz2"), 60)
+        ' This one goes from the server while the query runs, so its download fails.
+        Dim vanishing As String = Path.Combine(ftproot, "server1", "Maps", "DM-Vanish.ut2")
+        write(vanishing, 6000)
+        AddHandler f.rtstatus.TextChanged, Sub() If f.rtstatus.Text.Contains("Downloading DM-Vanish.ut2") Then IO.File.Delete(vanishing)
         f.mnuUTqF.PerformClick()
         Assert.True(f.CheckBox2.Visible)
         Assert.False(f.CheckBox1.Visible)
@@ -55,10 +59,12 @@ Public Class QueryTests
         f.Text2.Text = httpurl
         f.Check1.Checked = True
         f.command1.PerformClick()
-        Assert.Contains("Found 2 unreal files on game server.", f.rtstatus.Text)
+        Assert.Contains("Found 3 unreal files on game server.", f.rtstatus.Text)
         Assert.Contains("Downloading DM-Remote.ut2", f.rtstatus.Text)
         Assert.True(IO.File.Exists(Path.Combine(game, "Compressed", "DM-Remote.ut2.uz2")))
         Assert.False(IO.File.Exists(Path.Combine(game, "System", "DM-Remote.ut2")))
+        Assert.Contains("1 file(s) compresssed/moved successfully", f.rtstatus.Text)
+        Assert.True(f.command1.Enabled)
     End Sub
 
     <Fact>
@@ -66,6 +72,12 @@ Public Class QueryTests
         Dim game As String = newgame("System/Core.u", "Maps/DM-New.unr", "Maps/DM-Old.unr.uz")
         write(Path.Combine(game, "Textures", "Tiny.utx"), 100)
         Dim f As Form1 = configure(start(), game)
+        ' Editing a list of the version left while the dialog was open opens nothing.
+        f.MenuItem1.PerformClick()
+        Application.OpenForms.OfType(Of Form3)().Last().ComboBox1.SelectedItem = "Custom (2k4custom.ini)"
+        f.mnuUT2k3m.PerformClick()
+        answer(Nothing, "Yes")
+        Application.OpenForms.OfType(Of Form3)().Last().Button7.PerformClick()
         f.mnuUT1UZ.PerformClick()
         f.Text1.Text = game
         f.mnuLqt.PerformClick()

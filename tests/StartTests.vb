@@ -50,6 +50,10 @@ Public Class StartTests
         Assert.Contains("All files processed successfully", logged)
         Assert.True(IO.File.Exists(Path.Combine(ftproot, "auto", "DM-Auto.ut2.uz2")))
         Assert.Empty(Directory.GetFiles(comp))
+        ' A single folder is no unattended run: the agreement waits.
+        run = Process.Start("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRATIA.exe") & " " & comp)
+        Assert.False(run.WaitForExit(5000))
+        run.Kill()
     End Sub
 
 End Class

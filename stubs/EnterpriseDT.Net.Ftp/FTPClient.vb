@@ -87,6 +87,12 @@ Namespace EnterpriseDT.Net.Ftp
             client.Disconnect()
         End Sub
 
+        Public ReadOnly Property IsConnected As Boolean
+            Get
+                Return client IsNot Nothing AndAlso client.IsConnected
+            End Get
+        End Property
+
         ' Raises BytesTransferred each time about TransferNotifyInterval more bytes have moved.
         Private notified As Long
         Private Sub progress(ByVal p As FtpProgress)
