@@ -127,6 +127,7 @@ Public Class MenuTests
     <Fact>
     Public Sub HelpPrintDebugAboutAndStatusLabel()
         Dim f As Form1 = configure(start(), newgame())
+        Assert.True(IO.File.Exists(Path.Combine(Form1.apppath, "Help", "TORRATIA Readme.htm")))
         ' An explorer that notes the arguments it is given.
         Dim bin As String = newfolder()
         IO.File.WriteAllText(Path.Combine(bin, "explorer"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" >""$0.args""" & vbLf)
