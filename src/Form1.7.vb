@@ -296,10 +296,13 @@ Partial Public Class Form1
 
                                 utftp.Quit()
                             Catch ex As Exception
-                                ' folderlist still names the server's folder, so no copy is found to
-                                ' compress and the file is reported as FAIL.
+                                ' The server's folder may also stand on this machine, so compression
+                                ' looks where the download goes, cleared of any part that came; it
+                                ' finds nothing there and the file is reported as FAIL.
                                 rtupd(ex.Message, False, True)
                                 If utftp.IsConnected Then utftp.Quit()
+                                folderlist(toup(i)) = uccpath
+                                If System.IO.File.Exists(uccpath & "\" & filenames(toup(i))) Then Kill(uccpath & "\" & filenames(toup(i)))
                             End Try
                         End With
 

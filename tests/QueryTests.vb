@@ -43,18 +43,21 @@ Public Class QueryTests
         Dim game As String = newgame()
         Dim f As Form1 = configure(start(), game)
         ftpsettings("server1")
-        write(Path.Combine(ftproot, "server1", "Maps", "DM-Remote.ut2"), 6000)
-        write(Path.Combine(ftproot, "server1", "System", "Remote.u"), 6000)
-        write(Path.Combine(ftproot, "server1", "System", "Remote.u.uz2"), 60)
+        ' The server's folder also stands on this machine, which has its own copy of a package.
+        Dim served As String = newfolder()
+        write(Path.Combine(ftproot & served, "Maps", "DM-Remote.ut2"), 6000)
+        write(Path.Combine(ftproot & served, "System", "Remote.u"), 6000)
+        write(Path.Combine(ftproot & served, "System", "Remote.u.uz2"), 60)
         write(Path.Combine(httproot, "Remote.u.uz2"), 60)
         ' This one goes from the server while the query runs, so its download fails.
-        Dim vanishing As String = Path.Combine(ftproot, "server1", "Maps", "DM-Vanish.ut2")
+        Dim vanishing As String = Path.Combine(ftproot & served, "Maps", "DM-Vanish.ut2")
         write(vanishing, 6000)
+        write(Path.Combine(served, "Maps", "DM-Vanish.ut2"), 6000)
         AddHandler f.rtstatus.TextChanged, Sub() If f.rtstatus.Text.Contains("Downloading DM-Vanish.ut2") Then IO.File.Delete(vanishing)
         f.mnuUTqF.PerformClick()
         Assert.True(f.CheckBox2.Visible)
         Assert.False(f.CheckBox1.Visible)
-        f.Text1.Text = "/server1"
+        f.Text1.Text = served
         f.CheckBox2.Checked = True
         f.Text2.Text = httpurl
         f.Check1.Checked = True
@@ -63,6 +66,7 @@ Public Class QueryTests
         Assert.Contains("Downloading DM-Remote.ut2", f.rtstatus.Text)
         Assert.True(IO.File.Exists(Path.Combine(game, "Compressed", "DM-Remote.ut2.uz2")))
         Assert.False(IO.File.Exists(Path.Combine(game, "System", "DM-Remote.ut2")))
+        Assert.False(IO.File.Exists(Path.Combine(game, "Compressed", "DM-Vanish.ut2.uz2")))
         Assert.Contains("1 file(s) compresssed/moved successfully", f.rtstatus.Text)
         Assert.True(f.command1.Enabled)
     End Sub
