@@ -35,54 +35,54 @@ Partial Public Class Form1
         Me.mnuRedirect_list = New System.Windows.Forms.MenuItem
         Me.mnuSanityCheck = New System.Windows.Forms.MenuItem
         Me.MenuItem16 = New System.Windows.Forms.MenuItem
-        Me.MenuItem15 = New System.Windows.Forms.MenuItem
+        Me.mnuRedirectCleaner = New System.Windows.Forms.MenuItem
         Me.MenuItem11 = New System.Windows.Forms.MenuItem
         Me.mnuUpdate = New System.Windows.Forms.MenuItem
         Me.MenuItem13 = New System.Windows.Forms.MenuItem
         Me.MnuExit = New System.Windows.Forms.MenuItem
         Me.mnuConfigMain = New System.Windows.Forms.MenuItem
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.mnuSettings = New System.Windows.Forms.MenuItem
         Me.mnuMode = New System.Windows.Forms.MenuItem
         Me.mnuUT2k4 = New System.Windows.Forms.MenuItem
         Me.mnuU2XMPm = New System.Windows.Forms.MenuItem
         Me.mnuUT2k3m = New System.Windows.Forms.MenuItem
         Me.mnuUT1m = New System.Windows.Forms.MenuItem
         Me.mnuUT1UZ = New System.Windows.Forms.MenuItem
-        Me.MenuItem23 = New System.Windows.Forms.MenuItem
+        Me.mnuServerMode = New System.Windows.Forms.MenuItem
         Me.mnuUTql = New System.Windows.Forms.MenuItem
         Me.mnuUTqF = New System.Windows.Forms.MenuItem
-        Me.MenuItem22 = New System.Windows.Forms.MenuItem
+        Me.mnuRedirectMode = New System.Windows.Forms.MenuItem
         Me.mnuHqt = New System.Windows.Forms.MenuItem
         Me.mnuFqt = New System.Windows.Forms.MenuItem
         Me.mnuLqt = New System.Windows.Forms.MenuItem
         Me.MenuItem2 = New System.Windows.Forms.MenuItem
         Me.mnuFTP = New System.Windows.Forms.MenuItem
-        Me.MenuItem26 = New System.Windows.Forms.MenuItem
+        Me.mnuUTFTP = New System.Windows.Forms.MenuItem
         Me.MenuItem10 = New System.Windows.Forms.MenuItem
         Me.mnuClear_Cache = New System.Windows.Forms.MenuItem
-        Me.MenuItem25 = New System.Windows.Forms.MenuItem
-        Me.MenuItem27 = New System.Windows.Forms.MenuItem
-        Me.MenuItem28 = New System.Windows.Forms.MenuItem
-        Me.MenuItem7 = New System.Windows.Forms.MenuItem
+        Me.mnuProfiles = New System.Windows.Forms.MenuItem
+        Me.mnuNewProfile = New System.Windows.Forms.MenuItem
+        Me.mnuDeleteProfile = New System.Windows.Forms.MenuItem
+        Me.mnuExtras = New System.Windows.Forms.MenuItem
         Me.MnuCompress = New System.Windows.Forms.MenuItem
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem
+        Me.mnuBatchCompress = New System.Windows.Forms.MenuItem
         Me.MenuItem5 = New System.Windows.Forms.MenuItem
         Me.mnuDecompress = New System.Windows.Forms.MenuItem
-        Me.MenuItem9 = New System.Windows.Forms.MenuItem
+        Me.mnuBatchDecompress = New System.Windows.Forms.MenuItem
         Me.MenuItem12 = New System.Windows.Forms.MenuItem
-        Me.MenuItem21 = New System.Windows.Forms.MenuItem
-        Me.MenuItem17 = New System.Windows.Forms.MenuItem
-        Me.MenuItem18 = New System.Windows.Forms.MenuItem
+        Me.mnuMD5 = New System.Windows.Forms.MenuItem
+        Me.mnuFullMD5 = New System.Windows.Forms.MenuItem
+        Me.mnuQuickMD5 = New System.Windows.Forms.MenuItem
         Me.MenuItem20 = New System.Windows.Forms.MenuItem
         Me.mnuUinstall = New System.Windows.Forms.MenuItem
         Me.mnuUList = New System.Windows.Forms.MenuItem
         Me.MenuItem19 = New System.Windows.Forms.MenuItem
         Me.mnuConvertCache = New System.Windows.Forms.MenuItem
-        Me.MenuItem6 = New System.Windows.Forms.MenuItem
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem
-        Me.MenuItem24 = New System.Windows.Forms.MenuItem
+        Me.mnuHelpMain = New System.Windows.Forms.MenuItem
+        Me.mnuHelp = New System.Windows.Forms.MenuItem
+        Me.mnuPrintDebug = New System.Windows.Forms.MenuItem
         Me.MenuItem14 = New System.Windows.Forms.MenuItem
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem
+        Me.mnuAbout = New System.Windows.Forms.MenuItem
         Me.StatusBar1 = New System.Windows.Forms.StatusBar
         Me.StatusBarPanel1 = New System.Windows.Forms.StatusBarPanel
         Me.StatusBarPanel3 = New System.Windows.Forms.StatusBarPanel
@@ -211,12 +211,12 @@ Partial Public Class Form1
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuTORRATIA, Me.mnuConfigMain, Me.MenuItem25, Me.MenuItem7, Me.MenuItem6})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuTORRATIA, Me.mnuConfigMain, Me.mnuProfiles, Me.mnuExtras, Me.mnuHelpMain})
         '
         'mnuTORRATIA
         '
         Me.mnuTORRATIA.Index = 0
-        Me.mnuTORRATIA.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuRedirect_list, Me.mnuSanityCheck, Me.MenuItem16, Me.MenuItem15, Me.MenuItem11, Me.mnuUpdate, Me.MenuItem13, Me.MnuExit})
+        Me.mnuTORRATIA.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuRedirect_list, Me.mnuSanityCheck, Me.MenuItem16, Me.mnuRedirectCleaner, Me.MenuItem11, Me.mnuUpdate, Me.MenuItem13, Me.MnuExit})
         Me.mnuTORRATIA.Text = "TORRATIA"
         '
         'mnuRedirect_list
@@ -234,10 +234,10 @@ Partial Public Class Form1
         Me.MenuItem16.Index = 2
         Me.MenuItem16.Text = "-"
         '
-        'MenuItem15
+        'mnuRedirectCleaner
         '
-        Me.MenuItem15.Index = 3
-        Me.MenuItem15.Text = "Redirect Cleaner"
+        Me.mnuRedirectCleaner.Index = 3
+        Me.mnuRedirectCleaner.Text = "Redirect Cleaner"
         '
         'MenuItem11
         '
@@ -262,13 +262,13 @@ Partial Public Class Form1
         'mnuConfigMain
         '
         Me.mnuConfigMain.Index = 1
-        Me.mnuConfigMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem1, Me.mnuMode, Me.MenuItem23, Me.MenuItem22, Me.MenuItem2, Me.mnuFTP, Me.MenuItem26, Me.MenuItem10, Me.mnuClear_Cache})
+        Me.mnuConfigMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuSettings, Me.mnuMode, Me.mnuServerMode, Me.mnuRedirectMode, Me.MenuItem2, Me.mnuFTP, Me.mnuUTFTP, Me.MenuItem10, Me.mnuClear_Cache})
         Me.mnuConfigMain.Text = "Settings"
         '
-        'MenuItem1
+        'mnuSettings
         '
-        Me.MenuItem1.Index = 0
-        Me.MenuItem1.Text = "TORRATIA Settings..."
+        Me.mnuSettings.Index = 0
+        Me.mnuSettings.Text = "TORRATIA Settings..."
         '
         'mnuMode
         '
@@ -301,11 +301,11 @@ Partial Public Class Form1
         Me.mnuUT1UZ.Index = 4
         Me.mnuUT1UZ.Text = "UT 99 (UZ)"
         '
-        'MenuItem23
+        'mnuServerMode
         '
-        Me.MenuItem23.Index = 2
-        Me.MenuItem23.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuUTql, Me.mnuUTqF})
-        Me.MenuItem23.Text = "Game Server Query Mode"
+        Me.mnuServerMode.Index = 2
+        Me.mnuServerMode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuUTql, Me.mnuUTqF})
+        Me.mnuServerMode.Text = "Game Server Query Mode"
         '
         'mnuUTql
         '
@@ -317,11 +317,11 @@ Partial Public Class Form1
         Me.mnuUTqF.Index = 1
         Me.mnuUTqF.Text = "FTP"
         '
-        'MenuItem22
+        'mnuRedirectMode
         '
-        Me.MenuItem22.Index = 3
-        Me.MenuItem22.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHqt, Me.mnuFqt, Me.mnuLqt})
-        Me.MenuItem22.Text = "Redirect Query Mode"
+        Me.mnuRedirectMode.Index = 3
+        Me.mnuRedirectMode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHqt, Me.mnuFqt, Me.mnuLqt})
+        Me.mnuRedirectMode.Text = "Redirect Query Mode"
         '
         'mnuHqt
         '
@@ -348,10 +348,10 @@ Partial Public Class Form1
         Me.mnuFTP.Index = 5
         Me.mnuFTP.Text = "Redirect FTP Settings..."
         '
-        'MenuItem26
+        'mnuUTFTP
         '
-        Me.MenuItem26.Index = 6
-        Me.MenuItem26.Text = "Game Server FTP Settings..."
+        Me.mnuUTFTP.Index = 6
+        Me.mnuUTFTP.Text = "Game Server FTP Settings..."
         '
         'MenuItem10
         '
@@ -363,37 +363,37 @@ Partial Public Class Form1
         Me.mnuClear_Cache.Index = 8
         Me.mnuClear_Cache.Text = "Clear Cache"
         '
-        'MenuItem25
+        'mnuProfiles
         '
-        Me.MenuItem25.Index = 2
-        Me.MenuItem25.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem27, Me.MenuItem28})
-        Me.MenuItem25.Text = "Profiles"
+        Me.mnuProfiles.Index = 2
+        Me.mnuProfiles.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewProfile, Me.mnuDeleteProfile})
+        Me.mnuProfiles.Text = "Profiles"
         '
-        'MenuItem27
+        'mnuNewProfile
         '
-        Me.MenuItem27.Index = 0
-        Me.MenuItem27.Text = "New"
+        Me.mnuNewProfile.Index = 0
+        Me.mnuNewProfile.Text = "New"
         '
-        'MenuItem28
+        'mnuDeleteProfile
         '
-        Me.MenuItem28.Index = 1
-        Me.MenuItem28.Text = "Delete"
+        Me.mnuDeleteProfile.Index = 1
+        Me.mnuDeleteProfile.Text = "Delete"
         '
-        'MenuItem7
+        'mnuExtras
         '
-        Me.MenuItem7.Index = 3
-        Me.MenuItem7.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MnuCompress, Me.MenuItem8, Me.MenuItem5, Me.mnuDecompress, Me.MenuItem9, Me.MenuItem12, Me.MenuItem21, Me.MenuItem17, Me.MenuItem18, Me.MenuItem20, Me.mnuUinstall, Me.mnuUList, Me.MenuItem19, Me.mnuConvertCache})
-        Me.MenuItem7.Text = "Extras"
+        Me.mnuExtras.Index = 3
+        Me.mnuExtras.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MnuCompress, Me.mnuBatchCompress, Me.MenuItem5, Me.mnuDecompress, Me.mnuBatchDecompress, Me.MenuItem12, Me.mnuMD5, Me.mnuFullMD5, Me.mnuQuickMD5, Me.MenuItem20, Me.mnuUinstall, Me.mnuUList, Me.MenuItem19, Me.mnuConvertCache})
+        Me.mnuExtras.Text = "Extras"
         '
         'MnuCompress
         '
         Me.MnuCompress.Index = 0
         Me.MnuCompress.Text = "Compress File"
         '
-        'MenuItem8
+        'mnuBatchCompress
         '
-        Me.MenuItem8.Index = 1
-        Me.MenuItem8.Text = "Batch Compress Files"
+        Me.mnuBatchCompress.Index = 1
+        Me.mnuBatchCompress.Text = "Batch Compress Files"
         '
         'MenuItem5
         '
@@ -405,30 +405,30 @@ Partial Public Class Form1
         Me.mnuDecompress.Index = 3
         Me.mnuDecompress.Text = "Decompress File"
         '
-        'MenuItem9
+        'mnuBatchDecompress
         '
-        Me.MenuItem9.Index = 4
-        Me.MenuItem9.Text = "Batch Decompress Files"
+        Me.mnuBatchDecompress.Index = 4
+        Me.mnuBatchDecompress.Text = "Batch Decompress Files"
         '
         'MenuItem12
         '
         Me.MenuItem12.Index = 5
         Me.MenuItem12.Text = "-"
         '
-        'MenuItem21
+        'mnuMD5
         '
-        Me.MenuItem21.Index = 6
-        Me.MenuItem21.Text = "MD5 Tool"
+        Me.mnuMD5.Index = 6
+        Me.mnuMD5.Text = "MD5 Tool"
         '
-        'MenuItem17
+        'mnuFullMD5
         '
-        Me.MenuItem17.Index = 7
-        Me.MenuItem17.Text = "Batch Full MD5"
+        Me.mnuFullMD5.Index = 7
+        Me.mnuFullMD5.Text = "Batch Full MD5"
         '
-        'MenuItem18
+        'mnuQuickMD5
         '
-        Me.MenuItem18.Index = 8
-        Me.MenuItem18.Text = "Batch Quick MD5"
+        Me.mnuQuickMD5.Index = 8
+        Me.mnuQuickMD5.Text = "Batch Quick MD5"
         '
         'MenuItem20
         '
@@ -455,31 +455,31 @@ Partial Public Class Form1
         Me.mnuConvertCache.Index = 13
         Me.mnuConvertCache.Text = "Cache Converter"
         '
-        'MenuItem6
+        'mnuHelpMain
         '
-        Me.MenuItem6.Index = 4
-        Me.MenuItem6.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem3, Me.MenuItem24, Me.MenuItem14, Me.MenuItem4})
-        Me.MenuItem6.Text = "Help"
+        Me.mnuHelpMain.Index = 4
+        Me.mnuHelpMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHelp, Me.mnuPrintDebug, Me.MenuItem14, Me.mnuAbout})
+        Me.mnuHelpMain.Text = "Help"
         '
-        'MenuItem3
+        'mnuHelp
         '
-        Me.MenuItem3.Index = 0
-        Me.MenuItem3.Text = "Help"
+        Me.mnuHelp.Index = 0
+        Me.mnuHelp.Text = "Help"
         '
-        'MenuItem24
+        'mnuPrintDebug
         '
-        Me.MenuItem24.Index = 1
-        Me.MenuItem24.Text = "Print Debug"
+        Me.mnuPrintDebug.Index = 1
+        Me.mnuPrintDebug.Text = "Print Debug"
         '
         'MenuItem14
         '
         Me.MenuItem14.Index = 2
         Me.MenuItem14.Text = "-"
         '
-        'MenuItem4
+        'mnuAbout
         '
-        Me.MenuItem4.Index = 3
-        Me.MenuItem4.Text = "About TORRATIA..."
+        Me.mnuAbout.Index = 3
+        Me.mnuAbout.Text = "About TORRATIA..."
         '
         'StatusBar1
         '
@@ -618,7 +618,7 @@ Partial Public Class Form1
     End Sub
 
 #End Region
-    Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub Form1_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
     End Sub
 

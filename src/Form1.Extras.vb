@@ -75,11 +75,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+    Private Sub mnuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp.Click
         Shell("explorer """ & apppath & "\Help\TORRATIA Readme.htm""")
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         If frmabout.IsDisposed = True Then
             frmabout = New frmAbout()
         End If
@@ -139,7 +139,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         FolderBrowserDialog1.Reset()
         ' Opening the dialog at the current text lets the user start from the folder already
         ' entered.
@@ -290,13 +290,13 @@ Partial Public Class Form1
             errorflag = "True"
         End If
     End Sub
-    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
+    Private Sub mnuBatchCompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBatchCompress.Click
         MsgBox("Select multiple files by holding down ctrl.")
         Dim mdata
         MnuCompress_Click("", mdata)
     End Sub
 
-    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
+    Private Sub mnuBatchDecompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBatchDecompress.Click
         MsgBox("Select multiple files by holding down ctrl.")
         Dim mdata
         mnuDecompress_Click("", mdata)
@@ -316,7 +316,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
+    Private Sub mnuRedirectCleaner_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirectCleaner.Click
         Dim i, j, exist
         Dim t0, t2, maxi As Integer
         Dim t1, t3, ext As String
@@ -591,7 +591,7 @@ Partial Public Class Form1
         uccfiles(choosefiles("Compressed files|*.uz2;*.uz;*.lzma", TypeOf sender Is String), "decompress", "", decomppath)
     End Sub
 
-    Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click
+    Private Sub mnuMD5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMD5.Click
         If frmmd5.IsDisposed = True Then
             frmmd5 = New frmMD5()
         End If
@@ -599,9 +599,9 @@ Partial Public Class Form1
     End Sub
 
     ' Batch Full MD5 (mastermd5 -f, with the GUID) and Batch Quick MD5 (-q).
-    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click, MenuItem18.Click
+    Private Sub mnuFullMD5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFullMD5.Click, mnuQuickMD5.Click
         Dim mode As String = "-q"
-        If sender Is MenuItem17 Then mode = "-f"
+        If sender Is mnuFullMD5 Then mode = "-f"
         Dim packages() As String = choosefiles("*.u*|*.u*", True)
         Dim q, returnedstring As String
         disable_items()

@@ -192,7 +192,7 @@ Partial Public Class Form1
         tcount = tcount - 1
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles command1.Click
+    Private Sub command1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles command1.Click
         rtstatus.Clear()
         torratia()
     End Sub
@@ -240,7 +240,7 @@ Partial Public Class Form1
         Console.WriteLine(msg)
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub mnuSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSettings.Click
         ' The settings window is only recreated after it has been closed and disposed; otherwise
         ' the existing one is shown again.
         If form3.IsDisposed = True Then
@@ -339,7 +339,7 @@ Partial Public Class Form1
         readreg()
     End Sub
 
-    Private Sub MenuItem27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem27.Click
+    Private Sub mnuNewProfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewProfile.Click
         Dim name As String = InputBox("Name of the new profile:", "New Profile")
         If name = "" Then Exit Sub
         SaveSetting("TORRATIA2_" & name, "Config", "mode", utversion)
@@ -347,7 +347,7 @@ Partial Public Class Form1
         ComboBox1.SelectedIndex = ComboBox1.Items.Add(name)
     End Sub
 
-    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click
+    Private Sub mnuDeleteProfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteProfile.Click
         If ComboBox1.SelectedIndex <= 0 Then
             rtupd("The Default profile cannot be deleted.", False, True)
             Exit Sub
@@ -360,7 +360,7 @@ Partial Public Class Form1
     End Sub
 
     ' Redirect FTP Settings ("r") and Game Server FTP Settings share frmftp.
-    Private Sub mnuFTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFTP.Click, MenuItem26.Click
+    Private Sub mnuFTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFTP.Click, mnuUTFTP.Click
         If frmftp.IsDisposed = True Then
             frmftp = New frmftp
         End If
@@ -395,7 +395,7 @@ Partial Public Class Form1
     End Sub
 
     ' The current settings for a bug report; no password is shown.
-    Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
+    Private Sub mnuPrintDebug_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrintDebug.Click
         rtupd("TORRATIA version " & Versionstr & ", game version " & utversion & ", profile " & sufprofile, False, True)
         rtupd("uccpath=" & uccpath & " fileloc=" & fileloc & " comppath=" & comppath & " decomppath=" & decomppath, False, True)
         rtupd("cfolder=" & cfolder & " ccfolder=" & ccfolder & " ftptempfolder=" & ftptempfolder, False, True)

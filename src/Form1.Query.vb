@@ -443,13 +443,13 @@ enditall:
 
     ' Turns off what starts work, so that no second run starts in the middle of one.
     Sub disable_items()
-        For Each item As Object In New Object() {command1, command5, mnuTORRATIA, mnuConfigMain, MenuItem25, MenuItem7, ComboBox1}
+        For Each item As Object In New Object() {command1, command5, mnuTORRATIA, mnuConfigMain, mnuProfiles, mnuExtras, ComboBox1}
             item.Enabled = False
         Next
     End Sub
 
     Sub enable_items()
-        For Each item As Object In New Object() {command1, command5, mnuTORRATIA, mnuConfigMain, MenuItem25, MenuItem7, ComboBox1}
+        For Each item As Object In New Object() {command1, command5, mnuTORRATIA, mnuConfigMain, mnuProfiles, mnuExtras, ComboBox1}
             item.Enabled = True
         Next
     End Sub

@@ -47,14 +47,14 @@ Partial Public Class Form1
     Friend WithEvents command2 As System.Windows.Forms.Button
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents mnuTORRATIA As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelpMain As System.Windows.Forms.MenuItem
     Friend WithEvents mnuConfigMain As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSettings As System.Windows.Forms.MenuItem
     Friend WithEvents StatusBar1 As System.Windows.Forms.StatusBar
     Friend WithEvents StatusBarPanel1 As System.Windows.Forms.StatusBarPanel
     Friend WithEvents StatusBarPanel2 As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.MenuItem
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents mnuUpdate As System.Windows.Forms.MenuItem
     Friend WithEvents mnuRedirect_list As System.Windows.Forms.MenuItem
@@ -68,9 +68,9 @@ Partial Public Class Form1
     Friend WithEvents mnuLqt As System.Windows.Forms.MenuItem
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
-    Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExtras As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuBatchCompress As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuBatchDecompress As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuConvertCache As System.Windows.Forms.MenuItem
@@ -80,23 +80,23 @@ Partial Public Class Form1
     Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
     Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
-    Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRedirectCleaner As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem19 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUinstall As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUList As System.Windows.Forms.MenuItem
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem18 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFullMD5 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuQuickMD5 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem21 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuMD5 As System.Windows.Forms.MenuItem
 
-    Friend WithEvents MenuItem22 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem23 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRedirectMode As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuServerMode As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUTql As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUTqF As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem26 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuUTFTP As System.Windows.Forms.MenuItem
     Friend WithEvents mnuMode As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUT2k4 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuU2XMPm As System.Windows.Forms.MenuItem
@@ -104,10 +104,10 @@ Partial Public Class Form1
     Friend WithEvents mnuUT1m As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
     Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
-    Friend WithEvents MenuItem24 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem25 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem27 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem28 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPrintDebug As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuProfiles As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNewProfile As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDeleteProfile As System.Windows.Forms.MenuItem
     Friend WithEvents StatusBarPanel4 As System.Windows.Forms.StatusBarPanel
     Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
     Friend WithEvents Label4 As System.Windows.Forms.Label

@@ -109,7 +109,7 @@ nopath:
         Exit Sub
     End Sub
 
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles text4.TextChanged
+    Private Sub text4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles text4.TextChanged
 
     End Sub
 

@@ -16,7 +16,7 @@ Public Class ExtrasTests
         f.MnuCompress.PerformClick()
         answer(Nothing, "OK")
         answer("""" & Path.Combine(game, "Maps", "DM-Two.ut2") & """ """ & Path.Combine(game, "Maps", "DM-Three.ut2") & """", "Open")
-        f.MenuItem8.PerformClick()
+        f.mnuBatchCompress.PerformClick()
         For Each name As String In {"DM-One", "DM-Two", "DM-Three"}
             Assert.True(IO.File.Exists(Path.Combine(game, "Compressed", name & ".ut2.uz2")), name)
         Next
@@ -26,7 +26,7 @@ Public Class ExtrasTests
         f.mnuDecompress.PerformClick()
         answer(Nothing, "OK")
         answer("""" & Path.Combine(game, "Compressed", "DM-Two.ut2.uz2") & """", "Open")
-        f.MenuItem9.PerformClick()
+        f.mnuBatchDecompress.PerformClick()
         For Each name As String In {"DM-One", "DM-Two"}
             Assert.Equal(IO.File.ReadAllBytes(Path.Combine(game, "Maps", name & ".ut2")), IO.File.ReadAllBytes(Path.Combine(game, "Decompressed", name & ".ut2")))
         Next
@@ -40,7 +40,7 @@ Public Class ExtrasTests
         Dim package As String = Path.Combine(game, "System", "Sum.u")
         Dim md5 As String = BitConverter.ToString(System.Security.Cryptography.MD5.Create().ComputeHash(IO.File.ReadAllBytes(package))).Replace("-", "").ToLower()
         Dim f As Form1 = configure(start(), game)
-        f.MenuItem21.PerformClick()
+        f.mnuMD5.PerformClick()
         Dim tool As frmMD5 = Application.OpenForms.OfType(Of frmMD5)().Single()
         tool.TextBox3.Text = package
         tool.Button1.PerformClick()
@@ -50,7 +50,7 @@ Public Class ExtrasTests
         Assert.Equal("Your path to ucc.exe isn't valid", tool.rtb1.Text)
         Form1.uccpath = Path.Combine(game, "System")
         answer(package, "Open")
-        f.MenuItem17.PerformClick()
+        f.mnuFullMD5.PerformClick()
         Assert.Contains("Sum.u  MD5: " & md5 & "  GUID: ", f.rtstatus.Text)
     End Sub
 

@@ -58,7 +58,7 @@ Public Class MenuTests
         dialog.Text1.Text = "redirect.example"
         dialog.Text3.Text = "pass1"
         dialog.Button1.PerformClick()
-        f.MenuItem26.PerformClick()
+        f.mnuUTFTP.PerformClick()
         dialog = Application.OpenForms.OfType(Of frmftp)().Last()
         dialog.Text1.Text = "server.example"
         dialog.Text3.Text = "pass2"
@@ -84,14 +84,14 @@ Public Class MenuTests
     Public Sub ProfilesKeepTheirOwnSettingsAndCanBeDeleted()
         Dim f As Form1 = start()
         answer("LAN", "OK")
-        f.MenuItem27.PerformClick()
+        f.mnuNewProfile.PerformClick()
         Assert.Equal({"LAN", "Profile: LAN"}, {f.ComboBox1.Text, f.StatusBar1.Panels(3).Text})
         f.Text2.Text = "http://lan.example/"
         f.ComboBox1.SelectedIndex = 0
         Assert.Equal("http://uz2.gameservers.net/ut2004/", f.Text2.Text)
         f.ComboBox1.SelectedItem = "LAN"
         Assert.Equal("http://lan.example/", f.Text2.Text)
-        f.MenuItem28.PerformClick()
+        f.mnuDeleteProfile.PerformClick()
         Assert.Equal({"Default"}, f.ComboBox1.Items.Cast(Of String)().ToArray())
         Assert.Equal({"Default"}, f.parse_profile())
     End Sub
@@ -134,7 +134,7 @@ Public Class MenuTests
         Process.Start("chmod", "+x " & Path.Combine(bin, "explorer")).WaitForExit()
         Dim searchpath As String = Environ("PATH")
         Environment.SetEnvironmentVariable("PATH", bin & ":" & searchpath)
-        f.MenuItem3.PerformClick()
+        f.mnuHelp.PerformClick()
         Environment.SetEnvironmentVariable("PATH", searchpath)
         Dim args As String = Path.Combine(bin, "explorer.args")
         For i As Integer = 1 To 50
@@ -144,11 +144,11 @@ Public Class MenuTests
         Assert.Equal({Form1.apppath & "\Help\TORRATIA Readme.htm"}, IO.File.ReadAllLines(args))
         Form1.ftppass = "secret1"
         For i As Integer = 1 To 5
-            f.MenuItem24.PerformClick()
+            f.mnuPrintDebug.PerformClick()
         Next
         Assert.Contains("uccpath=" & Form1.uccpath, f.rtstatus.Text)
         Assert.DoesNotContain("secret1", f.rtstatus.Text)
-        f.MenuItem4.PerformClick()
+        f.mnuAbout.PerformClick()
         Assert.Contains("3.02", Application.OpenForms.OfType(Of frmAbout)().Single().Label1.Text)
         ' Lines of the status text are selected and scrolled to, as a user does.
         f.Activate()

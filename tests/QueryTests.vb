@@ -77,7 +77,7 @@ Public Class QueryTests
         write(Path.Combine(game, "Textures", "Tiny.utx"), 100)
         Dim f As Form1 = configure(start(), game)
         ' Editing a list of the version left while the dialog was open opens nothing.
-        f.MenuItem1.PerformClick()
+        f.mnuSettings.PerformClick()
         Application.OpenForms.OfType(Of Form3)().Last().ComboBox1.SelectedItem = "Custom (2k4custom.ini)"
         f.mnuUT2k3m.PerformClick()
         answer(Nothing, "Yes")
@@ -86,7 +86,7 @@ Public Class QueryTests
         f.Text1.Text = game
         f.mnuLqt.PerformClick()
         f.Text2.Text = newfolder()
-        f.MenuItem1.PerformClick()
+        f.mnuSettings.PerformClick()
         Dim settings As Form3 = Application.OpenForms.OfType(Of Form3)().Last()
         settings.Text1.Text = Path.Combine(game, "System")
         settings.Check4.Checked = True
@@ -123,7 +123,7 @@ Public Class QueryTests
         f.command1.PerformClick()
         Assert.Contains("Files missing on redirect server:" & vbCrLf & "DM-New.ut2" & vbCrLf & "===", f.rtstatus.Text)
         Assert.Equal({"DM-New.ut2.uz2"}, Directory.GetFiles(Path.Combine(game, "Compressed")).Select(Function(p) Path.GetFileName(p)).ToArray())
-        f.MenuItem15.PerformClick()
+        f.mnuRedirectCleaner.PerformClick()
         Assert.Contains("Found 0 files on the redirect that aren't used locally", f.rtstatus.Text)
     End Sub
 
@@ -136,13 +136,13 @@ Public Class QueryTests
         Dim f As Form1 = configure(start(), game)
         f.mnuLqt.PerformClick()
         f.Text2.Text = redirect
-        f.MenuItem15.PerformClick()
+        f.mnuRedirectCleaner.PerformClick()
         Assert.Contains("Files on redirect, but missing locally:" & vbCrLf & "DM-Unused.ut2.uz2" & vbCrLf & "===", f.rtstatus.Text)
         Assert.Contains("Found 1 files on the redirect that aren't used locally", f.rtstatus.Text)
         ' A recursive listing of a folder that does not exist finds nothing.
         f.CheckBox1.Checked = True
         f.Text1.Text = Path.Combine(game, "Gone")
-        f.MenuItem15.PerformClick()
+        f.mnuRedirectCleaner.PerformClick()
         Assert.Contains("No unreal related files found locally!", f.rtstatus.Text)
         Assert.False(IO.File.Exists(Path.Combine(game, "System", "~RSClist.bat")))
     End Sub
