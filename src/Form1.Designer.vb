@@ -640,49 +640,47 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Application.EnableVisualStyles()
-        Dim instance As Object
+        Dim frun As Object
         If frmSplash.automated Then
             utversion = frmSplash.automode
-            instance = 1
+            frun = 1
         Else
-            Dim readver As Object
-            readver = GetSetting("TORRATIA2", "Global", "current", "")
-            If readver <> "" Then
-                readver = "TORRATIA2_" + readver
+            Dim regsec As Object
+            regsec = GetSetting("TORRATIA2", "Global", "current", "")
+            If regsec <> "" Then
+                regsec = "TORRATIA2_" + regsec
             Else
-                readver = "TORRATIA2"
+                regsec = "TORRATIA2"
             End If
             ' The "current" setting names the active profile, whose settings live under
             ' "TORRATIA2_<name>"; with none, "TORRATIA2" is read. A missing mode defaults to 4, UT 2004.
-            utversion = GetSetting(readver, "Config", "mode", "4")
-            instance = GetSetting("TORRATIA2", "Global", "frun", "0")
+            utversion = GetSetting(regsec, "Config", "mode", "4")
+            frun = GetSetting("TORRATIA2", "Global", "frun", "0")
         End If
 
         apppath = Application.StartupPath
         Versionstr = "3.02"
 
-        Dim x As Object, dstatus As String
-        Dim Y As Object
+        Dim stamp As Object
         ' Values outside 1 to 5 select no game version handler.
         Select Case utversion
-            Case Is = 1
-                mnuUT1m_Click(x, x)
-            Case Is = 2
-                mnuUT2k3m_Click(x, x)
-            Case Is = 3
-                mnuU2XMPm_Click(x, x)
-            Case Is = 4
-                mnuUT2k4_Click(x, x)
-            Case Is = 5
-                mnuUT1UZ_Click(x, x)
+            Case 1
+                mnuUT1m_Click(Nothing, Nothing)
+            Case 2
+                mnuUT2k3m_Click(Nothing, Nothing)
+            Case 3
+                mnuU2XMPm_Click(Nothing, Nothing)
+            Case 4
+                mnuUT2k4_Click(Nothing, Nothing)
+            Case 5
+                mnuUT1UZ_Click(Nothing, Nothing)
         End Select
         If frmSplash.automated Then
-            ' Only automated runs stamp the ready line with the time; otherwise Y is Nothing and
-            ' adds nothing.
-            Y = Now
+            ' Only automated runs stamp the ready line with the time; otherwise stamp is Nothing
+            ' and adds nothing.
+            stamp = Now
         End If
-        dstatus = "TORRATIA version " + Versionstr + " ready.  " & Y
-        rtupd(dstatus, True, True)
+        rtupd("TORRATIA version " + Versionstr + " ready.  " & stamp, True, True)
 
         Dim profiles As Object
         profiles = parse_profile()
@@ -700,8 +698,8 @@ Partial Public Class Form1
         End If
 
         initgui = True
-        ' Automated runs set instance to 1, so the first-run notice and flag are skipped.
-        If instance = 0 And Not frmSplash.automated Then
+        ' Automated runs set frun to 1, so the first-run notice and flag are skipped.
+        If frun = 0 And Not frmSplash.automated Then
             SaveSetting("TORRATIA2", "Global", "frun", "1")
             rtupd("This appears to be your first time running TORRATIA, click settings on", False, True)
             rtupd("the menu to configure TORRATIA.", False, True)

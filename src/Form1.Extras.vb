@@ -18,8 +18,7 @@ Partial Public Class Form1
         'this sub only reads data - it opens a connection to the redirect server, gets a list of the files there, and stores the information in mdata
         'tcount is used to indicate the total number of entries in mdata - this is a max which is found in the loop and stored temporarily.  mdata() is dimmensioned in this sub to tcount+1 after filtering relevant file types
         'This subroutine looks for compression file types only
-        Dim q As String = "Getting redirect file listing via FTP, please wait..."
-        rtupd(q, False, True)
+        rtupd("Getting redirect file listing via FTP, please wait...", False, True)
 
 
         Dim ftpc As New FTPClient()
@@ -42,21 +41,18 @@ Partial Public Class Form1
             ftpc.TransferType = FTPTransferType.BINARY
             ' With no base path, the listing is taken from the login directory.
             If ftppath <> "" Then ftpc.ChDir(ftppath)
-            Dim q1 As String = "Connected"
-            rtupd(q1, False, True)
+            rtupd("Connected", False, True)
             rList = ftpc.Dir()
             ftpc.Quit()
         Catch ex As Exception
-            Dim tque As String = ex.Message
-            rtupd(tque, False, True)
+            rtupd(ex.Message, False, True)
             If ftpc.IsConnected Then ftpc.Quit()
             ' Returning here leaves tcount and mdata as the caller passed them, so callers must
             ' check errflag before reading them.
             errflag = 1
             Return
         End Try
-        Dim q2 As String = "Got file list, parsing data..."
-        rtupd(q2, False, True)
+        rtupd("Got file list, parsing data...", False, True)
         'we should only return files with the compression extension given.  The compext field will only have the correct four letters in it
         tcount = -1
         Dim i, rname
@@ -89,8 +85,7 @@ Partial Public Class Form1
 
 
     Private Sub Label3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label3.Click
-        Dim q1 As String = ""
-        rtupd(q1, True, True)
+        rtupd("", True, True)
     End Sub
 
     Private Sub mnuHqt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHqt.Click
@@ -152,8 +147,7 @@ Partial Public Class Form1
         'this sub only reads data - it opens a connection to the redirect server, gets a list of the files there, and stores the information in mdata
         'tcount is used to indicate the total number of entries in mdata - this is a max which is found in the loop and stored temporarily.  mdata() is dimmensioned in this sub to tcount+1 after filtering relevant file types
         'This subroutine looks for compression file types only
-        Dim q As String = "Getting redirect file listing via Local Dir, please wait..."
-        rtupd(q, False, True)
+        rtupd("Getting redirect file listing via Local Dir, please wait...", False, True)
 
         Dim folderpath, filespec
         tcount = -1 'redimension to one - we will dimension to tcount later
@@ -210,13 +204,11 @@ Partial Public Class Form1
     ''' their extension.
     ''' </summary>
     Sub filelist(ByRef fdata() As String, ByRef dirdata() As String, ByRef nfiles As Integer, ByRef errorflag As String) ' Produces a listing of file data from the FileLoc folder or subfolder
-        Dim q As String = "Getting directory listing of " & Text1.Text & " folder..."
-        rtupd(q, False, True)
+        rtupd("Getting directory listing of " & Text1.Text & " folder...", False, True)
         Dim temp As Object
         temp = Dir(Text1.Text & "\*.u*")
         If temp = "" Then
-            q = "No unreal related files found in " & fileloc
-            rtupd(q, True, True)
+            rtupd("No unreal related files found in " & fileloc, True, True)
             errorflag = "True"
             Exit Sub
         Else
@@ -242,11 +234,9 @@ Partial Public Class Form1
     Sub filelist_recursive(ByRef fdata() As String, ByRef dirdata() As String, ByRef nfiles As Integer, ByRef errorflag As String) ' Produces a recursive listing of file data from the FileLoc folder or subfolder
         'use dir /B/S
 
-        Dim q As String
-        Dim comspec, qcom, combatch, filelist, retcode
+        Dim comspec, qcom, combatch, filelist, line
         Dim qt As String = """"
-        q = "Getting recursive directory listing of " & Text1.Text & " folder..."
-        rtupd(q, False, True)
+        rtupd("Getting recursive directory listing of " & Text1.Text & " folder...", False, True)
         combatch = uccpath & "\~RSClist.bat"
         filelist = uccpath & "\~RSCfilelist.txt"
         FileOpen(4, combatch, OpenMode.Output)
@@ -260,10 +250,9 @@ Partial Public Class Form1
         qcom = comspec & " /c " & qt & combatch & qt ' Shell command to execute batch. Qt = quotation mark, bypasses same mark in spaces ("Program Files")
         ' Shell waits for the batch to finish, so the list file is complete before it is opened
         ' below.
-        retcode = Shell(qcom, AppWinStyle.Hide, True)
+        Shell(qcom, AppWinStyle.Hide, True)
         If Not File.Exists(filelist) Then
-            q = "Error opening file listing!"
-            rtupd(q, True, True)
+            rtupd("Error opening file listing!", True, True)
             errorflag = "True"
             Exit Sub
         Else
@@ -274,32 +263,29 @@ Partial Public Class Form1
         ' nfiles is not reset here, so it must arrive as 0. No trailing empty entry is added, so
         ' no decrement is needed.
         Do While Not EOF(4) = True
-            retcode = LineInput(4)
+            line = LineInput(4)
             ReDim Preserve dirdata(nfiles)
             ReDim Preserve fdata(nfiles)
-            fdata(nfiles) = System.IO.Path.GetFileName(retcode)
-            dirdata(nfiles) = System.IO.Path.GetDirectoryName(retcode)
+            fdata(nfiles) = System.IO.Path.GetFileName(line)
+            dirdata(nfiles) = System.IO.Path.GetDirectoryName(line)
             nfiles = nfiles + 1
         Loop
         FileClose(4)
         ' The list file is removed after reading, so every run writes a fresh one.
         Kill(filelist)
         If Val(nfiles) = 0 Then
-            q = "No unreal related files found locally!"
-            rtupd(q, True, True)
+            rtupd("No unreal related files found locally!", True, True)
             errorflag = "True"
         End If
     End Sub
     Private Sub mnuBatchCompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBatchCompress.Click
         MsgBox("Select multiple files by holding down ctrl.")
-        Dim mdata
-        MnuCompress_Click("", mdata)
+        MnuCompress_Click("", Nothing)
     End Sub
 
     Private Sub mnuBatchDecompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBatchDecompress.Click
         MsgBox("Select multiple files by holding down ctrl.")
-        Dim mdata
-        mnuDecompress_Click("", mdata)
+        mnuDecompress_Click("", Nothing)
     End Sub
 
     Private Sub mnuConvertCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuConvertCache.Click
@@ -318,16 +304,15 @@ Partial Public Class Form1
 
     Private Sub mnuRedirectCleaner_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirectCleaner.Click
         Dim i, j, exist
-        Dim t0, t2, maxi As Integer
-        Dim t1, t3, ext As String
-        Dim rdata() As String
-        Dim t1data() As String
-        Dim t2data() As String
-        Dim err1 As Integer
+        Dim dllcount, nup, maxi As Integer
+        Dim scount, statusstring, ext As String
+        Dim bigdll() As String
+        Dim filenames() As String
+        Dim folderlist() As String
+        Dim qerror As Integer
 
         If File.Exists(uccpath & "\~templist.txt") = True Then Kill(uccpath & "\~templist.txt")
-        Dim q As String = "Searching for files not used on gameserver, but still present on redirect"
-        rtupd(q, False, True)
+        rtupd("Searching for files not used on gameserver, but still present on redirect", False, True)
 
         ' Version 1 looks for lzma, 2 to 4 look for uz2 and 5 looks for uz. Any other value, such
         ' as a mod install path, ends the search before anything is disabled.
@@ -347,84 +332,74 @@ Partial Public Class Form1
             Case Else
                 Exit Sub
         End Select
-        q = "Getting file list from redirect server, please wait..."
-        rtupd(q, True, True)
+        rtupd("Getting file list from redirect server, please wait...", True, True)
 
         ' From here on, every exit path has to call enable_items.
         disable_items()
         Select Case qtype
             Case 1 'Redirect via HTTP
-                get_http(t0, rdata, maxi, ext, err1, "False")
+                get_http(dllcount, bigdll, maxi, ext, qerror, "False")
             Case 2 'Redirect via FTP
-                get_ftp(t0, rdata, maxi, ext, err1, "False")
+                get_ftp(dllcount, bigdll, maxi, ext, qerror, "False")
             Case 3 'Redirect via LOCAL
-                get_local(t0, rdata, maxi, ext, err1, "False")
+                get_local(dllcount, bigdll, maxi, ext, qerror, "False")
             Case Else
                 enable_items()
                 Exit Sub
         End Select
 
-        If err1 > 0 Then
+        If qerror > 0 Then
             enable_items()
             Exit Sub
         End If
-        If t0 = -1 Then
-            q = "No files found on redirect"
-            rtupd(q, False, True)
+        If dllcount = -1 Then
+            rtupd("No files found on redirect", False, True)
             enable_items()
             Exit Sub
         End If
-        ' & binds more loosely than +, so this shows t0 + 1, the number of redirect files.
-        q = t0 + 1 & " Files found on redirect server"
-        rtupd(q, False, True)
+        ' & binds more loosely than +, so this shows dllcount + 1, the number of redirect files.
+        rtupd(dllcount + 1 & " Files found on redirect server", False, True)
 
         If Me.CheckBox1.Checked Then
             'this is an amalgamation of filelist and batchout_specific
-            filelist_recursive(t1data, t2data, t1, t3)
+            filelist_recursive(filenames, folderlist, scount, statusstring)
         Else
-            filelist(t1data, t2data, t1, t3)
+            filelist(filenames, folderlist, scount, statusstring)
         End If
 
-        If t3 = "True" Then
+        If statusstring = "True" Then
             enable_items()
             Exit Sub
         End If
-        q = "Found " & t1 & " unreal files locally."
-        rtupd(q, False, True)
-        q = "======================================================"
-        rtupd(q, False, True)
-        ' t0 is a last index and t1 is a count, hence the different upper bounds. Redirect names
-        ' have already lost their compression extension, so "CTF-Face.unr" from the redirect
-        ' matches the local "CTF-Face.unr".
-        For i = 0 To t0
-            For j = 0 To t1 - 1
+        rtupd("Found " & scount & " unreal files locally.", False, True)
+        rtupd("======================================================", False, True)
+        ' dllcount is a last index and scount is a count, hence the different upper bounds.
+        ' Redirect names have already lost their compression extension, so "CTF-Face.unr" from the
+        ' redirect matches the local "CTF-Face.unr".
+        For i = 0 To dllcount
+            For j = 0 To scount - 1
                 ' As in torratia, upper-cased HTTP names also match by the local name's upper case.
-                If rdata(i) = t1data(j) Or (qtype = 1 And cscomp = False And rdata(i) = UCase(t1data(j))) Then
+                If bigdll(i) = filenames(j) Or (qtype = 1 And cscomp = False And bigdll(i) = UCase(filenames(j))) Then
                     exist = True
                     Exit For
                 End If
             Next j
             If exist = False Then
                 ' The heading is printed only before the first missing file.
-                If t2 = 0 Then
-                    q = "Files on redirect, but missing locally:"
-                    rtupd(q, False, True)
+                If nup = 0 Then
+                    rtupd("Files on redirect, but missing locally:", False, True)
                 End If
-                t2 = t2 + 1
-                q = rdata(i) & "." & ext
-                rtupd(q, False, True)
+                nup = nup + 1
+                rtupd(bigdll(i) & "." & ext, False, True)
             End If
             ' exist is cleared for every redirect file; otherwise one match would hide every later
             ' missing file.
             exist = False
         Next i
-        q = "======================================================"
-        rtupd(q, False, True)
-        q = "Found " & t2 & " files on the redirect that aren't used locally"
-        rtupd(q, False, True)
-        If t2 > 0 Then
-            q = "You can remove these files from your redirect if they aren't being used."
-            rtupd(q, False, True)
+        rtupd("======================================================", False, True)
+        rtupd("Found " & nup & " files on the redirect that aren't used locally", False, True)
+        If nup > 0 Then
+            rtupd("You can remove these files from your redirect if they aren't being used.", False, True)
         End If
         enable_items()
 
@@ -463,8 +438,7 @@ Partial Public Class Form1
     ''' it from. nfiles is a count.
     ''' </summary>
     Sub filelist_ftp(ByRef fdata() As String, ByRef dirdata() As String, ByRef nfiles As Integer, ByRef errorflag As String, ByVal ext As String)
-        Dim q As String = "Getting FTP directory listing of " & ftpfileloc & " folder..."
-        rtupd(q, False, True)
+        rtupd("Getting FTP directory listing of " & ftpfileloc & " folder...", False, True)
         Dim utftp As New FTPClient
         Dim paths() As String = {fixslash(ftpfileloc)}
         Try
@@ -499,8 +473,7 @@ Partial Public Class Form1
             Exit Sub
         End Try
         If nfiles = 0 Then
-            q = "No unreal related files found in " & ftpfileloc
-            rtupd(q, True, True)
+            rtupd("No unreal related files found in " & ftpfileloc, True, True)
             errorflag = "True"
         End If
     End Sub
@@ -638,9 +611,9 @@ Partial Public Class Form1
     ' Check (offered for HTTP only) gets the listing afresh and requests each file from the
     ' redirect, reporting those it does not serve. Both keep the names as the server sends them.
     Private Sub mnuRedirect_list_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedirect_list.Click, mnuSanityCheck.Click
-        Dim t0, maxi, err1, failed As Integer
+        Dim dllcount, maxi, qerror, failed As Integer
         Dim ext As String = "uz2"
-        Dim rdata() As String
+        Dim bigdll() As String
         Dim url As String = rurl
         Dim keepcase As Boolean = cscomp
         Select Case utversion
@@ -657,38 +630,38 @@ Partial Public Class Form1
         Select Case qtype
             Case 1
                 cscomp = True
-                get_http(t0, rdata, maxi, ext, err1, cachehtml)
+                get_http(dllcount, bigdll, maxi, ext, qerror, cachehtml)
                 cscomp = keepcase
             Case 2
-                get_ftp(t0, rdata, maxi, ext, err1, cachehtml)
+                get_ftp(dllcount, bigdll, maxi, ext, qerror, cachehtml)
             Case 3
-                get_local(t0, rdata, maxi, ext, err1, cachehtml)
+                get_local(dllcount, bigdll, maxi, ext, qerror, cachehtml)
         End Select
-        If err1 > 0 Then
+        If qerror > 0 Then
             rtupd("Could not get the redirect file list.", False, True)
             enable_items()
             Exit Sub
         End If
         If Strings.Right(url, 1) <> "/" Then url = url & "/"
-        For i As Integer = 0 To t0
+        For i As Integer = 0 To dllcount
             If sender Is mnuRedirect_list Then
-                rtupd(rdata(i) & "." & ext, False, True)
+                rtupd(bigdll(i) & "." & ext, False, True)
                 Continue For
             End If
             Try
-                Dim request As Net.WebRequest = Net.WebRequest.Create(url & rdata(i) & "." & ext)
+                Dim request As Net.WebRequest = Net.WebRequest.Create(url & bigdll(i) & "." & ext)
                 request.Method = "HEAD"
                 request.GetResponse().Close()
             Catch ex As Exception
-                rtupd(rdata(i) & "." & ext & " is not served: " & ex.Message, False, True)
+                rtupd(bigdll(i) & "." & ext & " is not served: " & ex.Message, False, True)
                 failed = failed + 1
             End Try
             Application.DoEvents()
         Next
         If sender Is mnuRedirect_list Then
-            rtupd(t0 + 1 & " files on the redirect server", False, True)
+            rtupd(dllcount + 1 & " files on the redirect server", False, True)
         Else
-            rtupd(t0 + 1 & " files checked, " & failed & " failed.", False, True)
+            rtupd(dllcount + 1 & " files checked, " & failed & " failed.", False, True)
         End If
         enable_items()
     End Sub

@@ -12,7 +12,6 @@ Partial Public Class Form1
     'Get redirect file list.
     Public Sub get_http(ByRef tcount As Integer, ByRef mdata() As String, ByRef offset As Integer, ByRef compext As String, ByRef errflag As Integer, ByRef cacheans As Boolean)
         Dim pos As Object
-        Dim lastslash As Object
         Dim intoutstream As StreamReader
         Dim WebPage As Object
         Dim buff As Byte()
@@ -20,9 +19,9 @@ Partial Public Class Form1
         Dim clentry As Object
         Dim p1 As Object
         Dim pos1 As Object
-        Dim clength As Object
-        Dim done As Object
-        Dim when2 As Object
+        Dim escape As Object
+        Dim original As Object
+        Dim unknown As Object
         rtupd("Getting redirect file listing via HTTP, please wait...")
 
         ' When this cache file exists it is used no matter what rurl is, so a stale listing
@@ -71,7 +70,6 @@ Partial Public Class Form1
         End If
         rtupd("Got file list, parsing data.....")
 
-        lastslash = -1
         ' mdata is reset to a single slot, so tcount must come in as 0 or the first store is out
         ' of range.
         ReDim mdata(0)
@@ -118,20 +116,20 @@ Partial Public Class Form1
                     Do
                         While InStr(1, mdata(tcount), "&amp;", CompareMethod.Text) <> 0
                             pos1 = InStr(1, mdata(tcount), "&amp;", CompareMethod.Text)
-                            clength = Mid(mdata(tcount), pos1, 5)
-                            done = mdata(tcount)
+                            escape = Mid(mdata(tcount), pos1, 5)
+                            original = mdata(tcount)
 
                             ' Drops the 5-character entity: "a&amp;b" has length 7 and pos1 2,
                             ' giving "a" & "&" & Right(…, 1) = "a&b".
-                            mdata(tcount) = Strings.Left(done, pos1 - 1) & "&" & Strings.Right(done, Len(done) - 4 - pos1)
+                            mdata(tcount) = Strings.Left(original, pos1 - 1) & "&" & Strings.Right(original, Len(original) - 4 - pos1)
                         End While
                         If InStr(pos, mdata(tcount), "%", CompareMethod.Text) <> 0 Then
                             pos1 = InStr(pos, mdata(tcount), "%", CompareMethod.Text)
-                            clength = Mid(mdata(tcount), pos1, 3)
-                            done = mdata(tcount)
+                            escape = Mid(mdata(tcount), pos1, 3)
+                            original = mdata(tcount)
                             ' The escapes are matched in lower case, so %5D and %5d give the same
                             ' character.
-                            Select Case LCase(clength)
+                            Select Case LCase(escape)
                                 Case "%20"
                                     [cchar] = " "
                                 Case "%5d"
@@ -160,20 +158,20 @@ Partial Public Class Form1
                                 Case "%2b"
                                     [cchar] = "+"
                                 Case Else
-                                    ' An unknown escape is put back unchanged and when2 ends the
+                                    ' An unknown escape is put back unchanged and the unknown flag ends the
                                     ' loop, since the same "%" would otherwise be found again on
                                     ' every pass.
-                                    [cchar] = clength
-                                    when2 = True
+                                    [cchar] = escape
+                                    unknown = True
                             End Select
                             ' Drops the 3-character escape: "a%20b" has length 5 and pos1 2,
                             ' giving "a" & " " & "b".
-                            mdata(tcount) = Strings.Left(done, pos1 - 1) & [cchar] & Strings.Right(done, Len(done) - 2 - pos1)
+                            mdata(tcount) = Strings.Left(original, pos1 - 1) & [cchar] & Strings.Right(original, Len(original) - 2 - pos1)
                             pos = pos1 + Len([cchar])
-                            If when2 = False Then
+                            If unknown = False Then
                                 Continue Do
                             Else
-                                when2 = False
+                                unknown = False
                                 Exit Do
                             End If
 

@@ -1,37 +1,22 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-    '#######END OF FORM DECLERATIONS
-#End Region
-
 #Region "Functions"
     ' The exception list torratia picks for the game version; clean reads it.
     Dim elist As String
     Public Sub torratia()
-        ' Chr(34) is a double quote; it wraps the file path on the ucc command line so paths with
-        ' spaces stay one argument.
-        Dim head As String = Chr(34)
-        Dim iscached As Boolean
-        If cachehtml = True Then
-            iscached = True
-        Else
-            iscached = False
-        End If
         elist = ""
-        Dim ext As Object = "compress"
+        Dim compcommand As Object = "compress"
         Dim tounzip As String
         Dim zextra As Integer
         ' An unknown version leaves here before any control is disabled, so nothing needs
         ' restoring.
         Select Case utversion
             Case "1"
-                tounzip = "uz"
                 tounzip = "lzma"
                 ' For version 1 the command is LZMACompress and the output is looked for with the
                 ' .lzma suffix.
-                ext = "LZMACompress"
+                compcommand = "LZMACompress"
                 zextra = -1
                 If elist_touse = "Original Content" Then
                     elist = apppath & "\elists\ut99\ut1.ini"
@@ -155,25 +140,23 @@ Partial Public Class Form1
         '\--------------------------------------------------------------------/
         Select Case qtype
             Case 1 '=== HTTP ================================================
-                get_http(dllcount, bigdll, zextra, tounzip, qerror, iscached)
+                get_http(dllcount, bigdll, zextra, tounzip, qerror, cachehtml)
             Case 2 '=== FTP =================================================
-                get_ftp(dllcount, bigdll, zextra, tounzip, qerror, iscached)
+                get_ftp(dllcount, bigdll, zextra, tounzip, qerror, cachehtml)
             Case 3 '=== Local ===============================================
-                get_local(dllcount, bigdll, zextra, tounzip, qerror, iscached)
+                get_local(dllcount, bigdll, zextra, tounzip, qerror, cachehtml)
         End Select
         ' Any error from the redirect listing ends the run before comparing.
         If qerror > 0 Then GoTo enditall '=== Code barfs when we don't here : (
 
         ' dllcount is the last index of bigdll, not a count, as the 0 To dllcount loop below
         ' shows; dllcount 9 means 10 files.
-        Dim xaz As String = dllcount + 1 & " files found on redirect server"
-        rtupd(xaz, False, True)
+        rtupd(dllcount + 1 & " files found on redirect server", False, True)
 
         '/--------------------------------------------------------------------\
         '|                      VARIABLES AND SUCH                            |
         '\--------------------------------------------------------------------/
-        Dim dc As Object
-        Dim qty As Object, works As String
+        Dim qty As Object
 
         '/--------------------------------------------------------------------\
         '|                      REMOVES EXTRA DATA                            |
@@ -185,8 +168,7 @@ Partial Public Class Form1
         If bigcount = "" Then bigcount = 0
         qty = Int(scount) + Int(bigcount)
 
-        works = "Found " & qty & " unreal files on game server.  " & scount & " are valid."
-        rtupd(works, False, True)
+        rtupd("Found " & qty & " unreal files on game server.  " & scount & " are valid.", False, True)
         rtupd("======================================================", False, True)
 
         '/--------------------------------------------------------------------\
@@ -204,7 +186,6 @@ Partial Public Class Form1
                     ' get_http upper-cases the redirect names when the compare is not
                     ' case-sensitive, so a name then also matches by its upper-case form.
                     If filenames(i) = bigdll(s) Or (qtype = 1 And cscomp = False And UCase(filenames(i)) = bigdll(s)) Then
-                        dc = dc + 1
                         found = True
                         Exit For '# found dll
                     End If
@@ -233,8 +214,7 @@ Partial Public Class Form1
         '\--------------------------------------------------------------------/
         If Check1.Checked And nup > 0 Then
             '**************** COMPRESS *****************************************
-            Dim comptemp As Object
-            Dim filetempty As Object
+            Dim sourcefile As Object
             ProgressBar1.Visible = True
             ' Value is set to i, which runs 1 to nup, so the range is 1 to nup. nup is at least 1
             ' here, so Minimum never passes Maximum.
@@ -288,7 +268,6 @@ Partial Public Class Form1
 
                                 ChDir(uccpath)
                                 rtupd("Downloading " & filenames(toup(i)), False, True)
-                                Dim tempname As String = filenames(toup(i))
                                 .Get(uccpath & "\" & filenames(toup(i)), filenames(toup(i)))
                                 ' Compression now reads the downloaded copy in uccpath; that copy is
                                 ' deleted at the end of this pass.
@@ -312,21 +291,21 @@ Partial Public Class Form1
                 '/--------------------------------------------------------------------\
                 '|                        COMPRESSES                                  |
                 '\--------------------------------------------------------------------/
-                comptemp = "ucc " + ext + " "
-                filetempty = folderlist(toup(i)) & "\" & filenames(toup(i))
-                Dim runcommand As String = comptemp & head & filetempty & head
+                sourcefile = folderlist(toup(i)) & "\" & filenames(toup(i))
+                ' The path is quoted so that a path with spaces stays one argument.
+                Dim runcommand As String = "ucc " + compcommand + " " & ControlChars.Quote & sourcefile & ControlChars.Quote
                 ' The code expects ucc to write its output beside the input with the suffix
                 ' appended, e.g. DM-Foo.ut2 becomes DM-Foo.ut2.uz2.
-                Dim zippedfile As Object = filetempty & "." & tounzip
+                Dim zippedfile As Object = sourcefile & "." & tounzip
                 Dim destfile As Object = comppath & "\" & System.IO.Path.GetFileName(zippedfile)
-                rtupd(filetempty, False, True)
+                rtupd(sourcefile, False, True)
                 rtupd("Compressing....", False, False)
                 ' Shell starts "ucc" by bare name, so the working directory has to be uccpath for
                 ' it to find ucc.exe there.
                 ChDir(uccpath)
                 ' Wait is True, so this blocks until ucc exits and the output check below sees the
                 ' finished file. A hidden window keeps the console from popping up.
-                Dim idid As Object = Shell(runcommand, AppWinStyle.Hide, True)
+                Shell(runcommand, AppWinStyle.Hide, True)
                 If System.IO.File.Exists(zippedfile) Then
                     rtupd("OK | ", False, False)
                     ' progtop counts files that reached comppath; it goes up once ucc produced
@@ -349,7 +328,7 @@ Partial Public Class Form1
                         End If
                     End If
                     If System.IO.File.Exists(destfile) Then
-                        Dim origsize As Object = FileLen(filetempty)
+                        Dim origsize As Object = FileLen(sourcefile)
                         Dim unzsize As Object = FileLen(destfile)
                         ' Truncated ratio of compressed to original size: 400,000 of 1,000,000
                         ' bytes shows "40%".

@@ -3,9 +3,6 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ' PUBLIC VARIABLES -----------------------------------------------------------------------------
-
-
     ' LOAD GLOBALS FROM REGISTRY
     Public Sub readreg()
 
@@ -15,11 +12,10 @@ Partial Public Class Form1
         Dim defftph As Object
         Dim defftpf As Object
         Dim defmap As Object
-        Dim defungp As Object
+        Dim defutftpf As Object
         Dim instvalue As Object
         Dim valuetou As Object
-        Dim tstuc As Object
-        Dim e As Object
+        Dim saveduccpath As Object
         Dim ftppassb() As Byte
         Dim utftppassb() As Byte
 
@@ -164,17 +160,17 @@ Partial Public Class Form1
         ' The stored text is converted to Boolean on assignment, so it must read as a Boolean,
         ' such as "True" or "False".
         ftppromptpw = GetSetting(regsec, regini, "ftppromptpw", "False")
-        ftppasv = GetSetting(regsec, regini, "ftppasv", CStr(False))
+        ftppasv = GetSetting(regsec, regini, "ftppasv", "False")
 
-        utftpserv = GetSetting(regsec, regini, "utftpsrv", defungp)
+        utftpserv = GetSetting(regsec, regini, "utftpsrv", defutftpf)
         utftpport = GetSetting(regsec, regini, "utftpport", "21")
         utftpuser = GetSetting(regsec, regini, "utftpuser", utftpuser)
         utftppath = GetSetting(regsec, regini, "utftppath", utftppath)
         utftppromptpw = GetSetting(regsec, regini, "utftppromptpw", "False")
-        utftppasv = GetSetting(regsec, regini, "utftppasv", CStr(False))
+        utftppasv = GetSetting(regsec, regini, "utftppasv", "False")
 
 
-        CheckBox2.Checked = GetSetting(regsec, regini, "usepaths", CStr(False)) 'Use Multiple Paths
+        CheckBox2.Checked = GetSetting(regsec, regini, "usepaths", "False") 'Use Multiple Paths
         copyfile = GetSetting(regsec, regini, "copyfile", "False")
         ignoredir = GetSetting(regsec, regini, "ignoredir", "True")
 
@@ -185,27 +181,27 @@ Partial Public Class Form1
         On Error Resume Next
         Dim regUCC As Microsoft.Win32.RegistryKey
         ' The install folder from HKLM takes priority over the saved uccpath. If the key or value
-        ' is missing, the error is cleared and MyVal stays Nothing.
+        ' is missing, the error is cleared and installfolder stays Nothing.
         regUCC = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(instvalue, False)
-        Dim MyVal As Object
-        MyVal = regUCC.GetValue(valuetou)
+        Dim installfolder As Object
+        installfolder = regUCC.GetValue(valuetou)
         regUCC.Close()
         Err.Clear()
         On Error GoTo 0
         ' Nothing compares equal to "", so a missing registry value falls back to the saved or
         ' default path.
-        If MyVal = "" Then
+        If installfolder = "" Then
             uccpath = GetSetting(regsec, regini, "uccpath", uccpath)
         Else
             ' For example, a folder of "C:\UT2004" gives "C:\UT2004\System".
-            uccpath = MyVal & "\System"
+            uccpath = installfolder & "\System"
         End If
         ' A saved uccpath still wins when ucc.exe exists there, so a path chosen by the user
         ' overrides the registry only if it is valid.
-        tstuc = GetSetting(regsec, regini, "uccpath", uccpath)
+        saveduccpath = GetSetting(regsec, regini, "uccpath", uccpath)
 
-        If IO.File.Exists(tstuc & "\ucc.exe") Then
-            uccpath = tstuc
+        If IO.File.Exists(saveduccpath & "\ucc.exe") Then
+            uccpath = saveduccpath
         End If
         ' Only one trailing backslash is removed, so "C:\UT2004\System\" becomes
         ' "C:\UT2004\System" before paths are built as uccpath & "\name".
@@ -219,7 +215,7 @@ Partial Public Class Form1
         comppath = GetSetting(regsec, regini, "uz2path", defmap)
       End If
       decomppath = GetSetting(regsec, regini, "decomppath", decomppath)
-        CheckBox1.Checked = GetSetting(regsec, regini, "recquery", CStr(True))
+        CheckBox1.Checked = GetSetting(regsec, regini, "recquery", "True")
         ' These "1"/"0" defaults convert to Boolean, with "1" giving True and "0" giving False.
         cscomp = GetSetting(regsec, regini, "casesenv", "1")
         cachehtml = GetSetting(regsec, regini, "cache", "0")
@@ -247,22 +243,22 @@ Partial Public Class Form1
           Text1.Text = ftpfileloc
         End If
 
-        ' Calling the menu handlers gives the menus the same state as a click would. Here e is
-        ' Nothing, and values outside the cases leave the menus unchanged.
+        ' Calling the menu handlers gives the menus the same state as a click would. Values
+        ' outside the cases leave the menus unchanged.
         Select Case qtype
             Case 1
-                Call mnuHqt_Click(Me, e)
+                Call mnuHqt_Click(Me, Nothing)
             Case 2
-                Call mnuFqt_Click(Me, e)
+                Call mnuFqt_Click(Me, Nothing)
             Case 3
-                Call mnuLqt_Click(Me, e)
+                Call mnuLqt_Click(Me, Nothing)
         End Select
 
         Select Case utqtype
             Case 1
-                Call mnuUTql_Click(Me, e)
+                Call mnuUTql_Click(Me, Nothing)
             Case 2
-                Call mnuUTqF_Click(Me, e)
+                Call mnuUTqF_Click(Me, Nothing)
         End Select
 
     End Sub
@@ -285,7 +281,7 @@ Partial Public Class Form1
     If Not IsNothing(utversion) Then
       Call writereg()
     End If
-    utversion = CStr(1)  '1 = UT1, 2 = UT2K3, 3 = U2XMP, 4 = UT2K4, 5 = UT1-Non Patch
+    utversion = 1  '1 = UT1, 2 = UT2K3, 3 = U2XMP, 4 = UT2K4, 5 = UT1-Non Patch
     readreg()
     mnuUT1m.Checked = True
     mnuUT2k3m.Checked = False
@@ -305,7 +301,7 @@ Partial Public Class Form1
     If Not IsNothing(utversion) Then
       Call writereg()
     End If
-    utversion = CStr(2)
+    utversion = 2
     readreg()
     mnuUT1m.Checked = False
     mnuUT2k3m.Checked = True
@@ -325,7 +321,7 @@ Partial Public Class Form1
     If Not IsNothing(utversion) Then
       Call writereg()
     End If
-    utversion = CStr(4)
+    utversion = 4
     readreg()
     mnuUT1m.Checked = False
     mnuUT2k3m.Checked = False

@@ -11,7 +11,6 @@ Partial Public Class Form1
 		Dim filext As Object
 		Select Case utversion
 			Case 1
-				filext = "uz"
 				filext = "lzma"
 			Case 2
 				filext = "uz2"
@@ -25,45 +24,43 @@ Partial Public Class Form1
 		
 		disable_items()
 		
-		Dim temp() As Object
-		ReDim temp(0)
-		Dim tempname As Object
-		tempname = Dir(comppath & "\*." & filext)
-		If tempname = "" Then
+		Dim uploads() As Object
+		ReDim uploads(0)
+		Dim filename As Object
+		filename = Dir(comppath & "\*." & filext)
+		If filename = "" Then
 			rtupd("No " & filext & " files found in compressed file folder, use 'TORRATIA Settings' to specify folder", True, True)
 			enable_items()
 			Exit Sub
 		End If
 		
 		ProgressBar1.Minimum = 0
-		temp(0) = tempname
-		Dim tempsize As Object
-		tempsize = FileLen(comppath & "\" & tempname)
+		uploads(0) = filename
+		Dim totalsize As Object
+		totalsize = FileLen(comppath & "\" & filename)
 		
 		Dim counter As Object
 		' Each pass stores the next Dir() result, so the last slot holds the empty end marker. For
 		' example, 3 files fill slots 0 to 3 and counter ends at 3.
-		Do While tempname <> ""
+		Do While filename <> ""
 			counter = counter + 1
-			ReDim Preserve temp(counter)
+			ReDim Preserve uploads(counter)
 			' Dir() with no arguments continues the listing begun with the pattern above.
-			tempname = Dir()
-			If tempname <> "" Then
-				tempsize = tempsize + FileLen(comppath & "\" & tempname)
+			filename = Dir()
+			If filename <> "" Then
+				totalsize = totalsize + FileLen(comppath & "\" & filename)
 			End If
-			temp(counter) = tempname
+			uploads(counter) = filename
 		Loop 
 		' The bar's range is the total bytes of all files, and Value grows by each file's size
 		' once that file is sent.
-		ProgressBar1.Maximum = tempsize
+		ProgressBar1.Maximum = totalsize
 		' Drops the empty end marker, so counter is the last real index: 2 for 3 files.
 		counter = counter - 1
 		rtupd("Found " & counter + 1 & " ." & filext & " files to upload to server", True, True)
 		Dim count As Object
 		Dim successful As Object
 		successful = True
-		Dim tchar As Object
-		tchar = Chr(34)
 		rtupd("Connecting to server...", False, False)
 		Dim ftph As FTPClient
 		ftph = New FTPClient
@@ -99,7 +96,7 @@ Partial Public Class Form1
 		Dim uploadedsize As Object
 		For count = 0 To counter
 			Application.DoEvents()
-			itemprogress = FileLen(comppath & "\" & temp(count))
+			itemprogress = FileLen(comppath & "\" & uploads(count))
 			' Raises BytesTransferred about 20 times per file. A 2,097,152-byte file notifies
 			' roughly every 104,858 bytes.
 			ftph.TransferNotifyInterval = itemprogress / 20
@@ -111,19 +108,19 @@ Partial Public Class Form1
 				itemprogress = Int(itemprogress / 1024) & " KB"
 			End If
 			
-			rtupd("Uploading " & temp(count) & " (" & itemprogress & ")", False, False)
+			rtupd("Uploading " & uploads(count) & " (" & itemprogress & ")", False, False)
 			
 			' The remote name has no folder part, so the file lands in the folder set by ChDir.
 			' A failed upload is reported and the others are still sent.
 			Try
-				ftph.Put(comppath & "\" & temp(count), temp(count))
+				ftph.Put(comppath & "\" & uploads(count), uploads(count))
 			Catch ex As Exception
 				rtupd(" FAIL: " & ex.Message, False, True)
 				successful = False
 				Continue For
 			End Try
 			
-			uploadedsize = uploadedsize + FileLen(comppath & "\" & temp(count))
+			uploadedsize = uploadedsize + FileLen(comppath & "\" & uploads(count))
 			ProgressBar1.Value = uploadedsize
 			rtstatus.AppendText("OK" & vbCrLf)
 		Next 
@@ -186,7 +183,7 @@ Partial Public Class Form1
 		Dim count As Integer
 		Dim char1 As String
 		Dim fix As String
-		For count = 1 To CInt(Len(path))
+		For count = 1 To Len(path)
 			char1 = Mid(path, count, 1)
 			If char1 = "\" Then
 				fix = fix & "/"
