@@ -191,14 +191,14 @@ nopath:
                 ' Output mode creates the missing file as an empty list before Notepad opens it.
                 FileOpen(1, e_list, OpenMode.Output)
                 FileClose(1)
-                ' The path is quoted so folders with spaces open correctly. Style 1 shows Notepad
+                ' The path is quoted so folders with spaces open correctly. NormalFocus shows Notepad
                 ' in a normal, focused window.
-                Dim openelist As Object = Shell("notepad """ & e_list & """", 1)
+                Shell("notepad """ & e_list & """", AppWinStyle.NormalFocus)
             End If
             Exit Sub
         Else
 
-            Dim openelist As Object = Shell("notepad """ & e_list & """", 1)
+            Shell("notepad """ & e_list & """", AppWinStyle.NormalFocus)
         End If
         Exit Sub
     End Sub

@@ -5,14 +5,11 @@ Imports System.IO
 Public Class TripleDES
 
     Dim key() As Byte = {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 22, 23, 24}
-    Dim kea() As Byte = {24, 23, 22, 21, 20, 19, 18, 17, 16, 15, 14, 13, 12, 11, 10, 9, 8, 7, 6, 5, 4, 3, 2, 1}
 
     Dim iv() As Byte = {1, 2, 3, 4, 5, 6, 7, 8}
-    Dim ia() As Byte = {8, 7, 6, 5, 4, 3, 2, 1}
 
     Public Function Encrypt(ByVal plainText As String) As Byte()
 
-        Dim NewEncoding As New UTF8Encoding
         Dim plainTextBytes() As Byte = System.Text.Encoding.Default.GetBytes(plainText)
 
         Dim tdes As New TripleDESCryptoServiceProvider()
@@ -34,7 +31,6 @@ Public Class TripleDES
 
     Public Function Decrypt(ByVal inputInbytes() As Byte) As String
 
-        Dim NewEncoding As New UTF8Encoding
         Dim tdes As New TripleDESCryptoServiceProvider()
         Dim ct As ICryptoTransform = tdes.CreateDecryptor(key, iv)
 
@@ -49,7 +45,6 @@ Public Class TripleDES
 
         cs.Close()
         ms.Close()
-        Dim NewEncoding2 As New UTF8Encoding
         Return Encoding.Default.GetString(plainTextBytes)
     End Function
 

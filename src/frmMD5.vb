@@ -19,7 +19,7 @@ Public Class frmMD5
         End If
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim filename As Object, ln As Object, myguid As Object, calllen As Object = Nothing, lnmin As Object
+        Dim filename As Object, uccargs As Object, fname As Object, readguid As Object = Nothing, md5type As Object
         Dim MD5 As Object = Nothing, Guid As Object = Nothing, qutemark As String = Chr(34), mycheck As Object, mycheck2 As Object
         Dim position As Object, guidtext As Object = Nothing
         Dim returnedstring As String = Nothing
@@ -33,29 +33,27 @@ Public Class frmMD5
         ' Full mode gives MD5Type 2 and reads the GUID. Quick mode gives MD5Type 0, never reads a
         ' GUID, and names the file without its extension, so "Foo.u" becomes FName "Foo".
         If RadioButton1.Checked = True Then
-            ln = "mastermd5 -f " & qutemark & filename & qutemark
-            calllen = True
-            lnmin = 2
-            myguid = filename
+            uccargs = "mastermd5 -f " & qutemark & filename & qutemark
+            readguid = True
+            md5type = 2
+            fname = filename
         Else
-            ln = "mastermd5 -q " & qutemark & filename & qutemark
-            lnmin = 0
-            myguid = Path.GetFileNameWithoutExtension(filename)
+            uccargs = "mastermd5 -q " & qutemark & filename & qutemark
+            md5type = 0
+            fname = Path.GetFileNameWithoutExtension(filename)
         End If
         If CheckBox4.Checked Then
             ' No tool output exists here, so the GUID step is skipped and the MD5 box stays blank.
-            calllen = False
+            readguid = False
         Else
             Dim p As New Process()
             Dim pi As New ProcessStartInfo()
-            Dim saveCodeBase As Object = Nothing
             pi.FileName = Form1.uccpath & "\ucc.exe"
-            pi.Arguments = ln
+            pi.Arguments = uccargs
             pi.UseShellExecute = False
             pi.RedirectStandardOutput = True
             p.StartInfo = pi
             p.StartInfo.CreateNoWindow = True
-            p.StartInfo.WorkingDirectory = saveCodeBase
             Try
                 p.Start()
             Catch ex As Exception
@@ -75,7 +73,7 @@ Public Class frmMD5
             End If
             MD5 = Mid(returnedstring, position + 7, 32)
         End If
-        If calllen Then
+        If readguid Then
             position = InStr(returnedstring, "GUID = [", CompareMethod.Text)
             ' "GUID = [" is 8 characters long.
             Guid = "," & "GUID=" & qutemark & Mid(returnedstring, position + 8, 32) & qutemark
@@ -93,8 +91,8 @@ Public Class frmMD5
         End If
         ' Only the UTSecure line carries the GUID and MaxGenerations. Optional is written as True
         ' or False.
-        mycheck = "Checks=(" & "FName=" & qutemark & Path.GetFileName(myguid) & qutemark & ",MD5=(" & qutemark & MD5 & qutemark & "),MD5Type=" & lnmin & ",Optional=" & CheckBox3.Checked & ")"
-        mycheck2 = "Checks=(" & "FName=" & qutemark & Path.GetFileName(myguid) & qutemark & ",MD5=(" & qutemark & MD5 & qutemark & "),MD5Type=" & lnmin & Guid & ",MaxGenerations=1,Optional=" & CheckBox3.Checked & ")"
+        mycheck = "Checks=(" & "FName=" & qutemark & Path.GetFileName(fname) & qutemark & ",MD5=(" & qutemark & MD5 & qutemark & "),MD5Type=" & md5type & ",Optional=" & CheckBox3.Checked & ")"
+        mycheck2 = "Checks=(" & "FName=" & qutemark & Path.GetFileName(fname) & qutemark & ",MD5=(" & qutemark & MD5 & qutemark & "),MD5Type=" & md5type & Guid & ",MaxGenerations=1,Optional=" & CheckBox3.Checked & ")"
         If CheckBox1.Checked Then
             ' This assignment replaces the output, so it must run before the AntiTCCC text is
             ' appended.
