@@ -529,7 +529,7 @@ Partial Public Class Form1
             rtupd(Path.GetFileName(pkg) & "....", False, False)
             Dim existed As Boolean = File.Exists(result)
             ChDir(uccpath)
-            Shell("ucc " & command & " " & Chr(34) & pkg & Chr(34), AppWinStyle.Hide, True)
+            Shell("ucc " & command & " " & ControlChars.Quote & pkg & ControlChars.Quote, AppWinStyle.Hide, True)
             If Not File.Exists(result) Then
                 rtupd("FAIL", False, True)
                 Continue For
@@ -579,7 +579,7 @@ Partial Public Class Form1
         Dim q, returnedstring As String
         disable_items()
         For Each pkg As String In packages
-            returnedstring = uccoutput("mastermd5 " & mode & " " & Chr(34) & pkg & Chr(34))
+            returnedstring = uccoutput("mastermd5 " & mode & " " & ControlChars.Quote & pkg & ControlChars.Quote)
             q = Path.GetFileName(pkg)
             If InStr(returnedstring, "MD5 = [", CompareMethod.Text) = 0 Then
                 rtupd(q & "  FAIL", False, True)
@@ -599,10 +599,10 @@ Partial Public Class Form1
         disable_items()
         If sender Is mnuUList Then
             rtupd("Contents of " & umod(0) & ":", False, True)
-            rtupd(uccoutput("umodunpack -l " & Chr(34) & umod(0) & Chr(34)), False, True)
+            rtupd(uccoutput("umodunpack -l " & ControlChars.Quote & umod(0) & ControlChars.Quote), False, True)
         Else
             rtupd("Installing " & umod(0) & "...", False, True)
-            rtupd(uccoutput("umodunpack -x " & Chr(34) & umod(0) & Chr(34)), False, True)
+            rtupd(uccoutput("umodunpack -x " & ControlChars.Quote & umod(0) & ControlChars.Quote), False, True)
         End If
         enable_items()
     End Sub

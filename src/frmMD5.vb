@@ -20,7 +20,7 @@ Public Class frmMD5
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim filename As Object, uccargs As Object, fname As Object, readguid As Object = Nothing, md5type As Object
-        Dim MD5 As Object = Nothing, Guid As Object = Nothing, qutemark As String = Chr(34), mycheck As Object, mycheck2 As Object
+        Dim MD5 As Object = Nothing, Guid As Object = Nothing, qutemark As String = ControlChars.Quote, mycheck As Object, mycheck2 As Object
         Dim position As Object, guidtext As Object = Nothing
         Dim returnedstring As String = Nothing
         rtb1.Clear()
